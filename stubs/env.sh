@@ -1,0 +1,10 @@
+# Umgebung für Start und Tests (mit source laden): Stand-ins einrichten, Anzeige, Variablen
+STUBS=$(cd "$(dirname "${BASH_SOURCE[0]}")" && pwd)
+export CAD_ROOT=${CAD_ROOT:-/var/tmp/cad-standin}
+bash "$STUBS/cad/setup.sh"
+bash "$STUBS/sftp/start.sh"
+export windir=$CAD_ROOT/Windows MONO_IOMAP=all PATH=$STUBS/bin:$PATH
+if [ -z "$DISPLAY" ]; then
+    [ -e /tmp/.X11-unix/X99 ] || { Xvfb :99 -screen 0 1280x1024x24 >/dev/null 2>&1 & sleep 2; }
+    export DISPLAY=:99
+fi
