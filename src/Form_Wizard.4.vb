@@ -20,6 +20,8 @@ Partial Public Class Form_Wizard
         ' With On Error Resume Next, a failing settings read, file access or XML load skips only
         ' that statement, and the wizard still opens.
         On Error Resume Next
+        ' Mono meldet Shown bei jedem Wieder-Einblenden erneut: die Prüfungen laufen nur einmal.
+        If einlesen = False Then Exit Sub
         ' The form stays hidden while the host, workgroup and project checks run, and is shown
         ' again before each question so the message box has a visible owner.
         Visible = False

@@ -23,7 +23,7 @@ Partial Public Class Form_Wizard
                     ' project's answer.
                     If File.Exists(PfadTmp & "\Prj.txt") Then File.Delete(PfadTmp & "\Prj.txt")
                     Dim startInfo As New ProcessStartInfo()
-                    startInfo.FileName = """" & Allpl_PathProgram & "\Prg\prjtool.exe"""
+                    startInfo.FileName = Allpl_PathProgram & "\Prg\prjtool.exe"
                     ' Quotes are stripped from the name so it cannot end the quoted argument
                     ' early.
                     startInfo.Arguments = """" & Projekt.Replace("""", "") & """ -getpath """ & PfadTmp & "\Prj.txt"""
@@ -36,7 +36,7 @@ Partial Public Class Form_Wizard
                     If PathTextArray(0).Trim = "" Then
                         Debug.Print("Alplan-Prj NEW: """ & Projekt & """ -create " & Allpl_NameMachine & " -name")
                         Dim startInfoNT As New ProcessStartInfo()
-                        startInfoNT.FileName = """" & Allpl_PathProgram & "\Prg\prjtool.exe"""
+                        startInfoNT.FileName = Allpl_PathProgram & "\Prg\prjtool.exe"
                         startInfoNT.Arguments = """" & Projekt.Replace("""", "") & """ -create " & Allpl_NameMachine & " -name"
                         startInfoNT.WindowStyle = ProcessWindowStyle.Hidden
                         Dim prozNT As Process = Process.Start(startInfoNT)
