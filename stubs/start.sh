@@ -5,4 +5,4 @@ cd "$(dirname "$0")/.."
 bash .ci/install
 source stubs/env.sh
 dotnet build src/syroraBIMeasyWizard.vbproj -c Release -nologo -v q
-exec mono src/bin/Release/net48/syroraBIMeasyWizard.exe
+LD_PRELOAD=$OEFFNER exec mono src/bin/Release/net48/syroraBIMeasyWizard.exe
