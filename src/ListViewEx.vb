@@ -74,6 +74,11 @@ Friend Class ListViewEx
 
         'Dieser Aufruf ist für den Komponenten-Designer erforderlich.
         InitializeComponent()
+        ' Mono: die Bildlaufleisten sind eigene Controls, ihr Scrollen erreicht WndProc nicht
+        For Each n In {"v_scroll", "h_scroll"}
+            Dim sb = GetType(ListView).GetField(n, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+            If sb IsNot Nothing Then AddHandler CType(sb.GetValue(Me), ScrollBar).ValueChanged, Sub() Anordnen()
+        Next
 
     End Sub
 
