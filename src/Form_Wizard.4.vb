@@ -244,6 +244,7 @@ Partial Public Class Form_Wizard
         iniWindows.WertSchreiben("Settings", "ProxyHost", Wizard.ProxyHost.ToString())
         iniWindows.WertSchreiben("Settings", "ProxyPort", Wizard.ProxyPort.ToString())
         iniWindows.WertSchreiben("Settings", "ProxyUser", Wizard.ProxyUser.ToString())
+        iniWindows.WertSchreiben("Settings", "ProxyPassword", Wizard.ProxyPassword.ToString())
     End Sub
 
     Private Sub But_back_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles But_back.Click

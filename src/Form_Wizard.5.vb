@@ -240,6 +240,7 @@ LBL_nextLine:
                     End If
                     ' The serial number is saved only after the code matched.
                     iniWindows.WertSchreiben("Settings", "LicenseID", a3_SN.Text.Trim)
+                    iniWindows.WertSchreiben("Settings", "LicenseCode", a3_FC.Text.Trim)
                     LicOK = True
                 End If
             End If

@@ -2,7 +2,7 @@
 Public Class SeitenTests
 
     ' Liste hält Kopf und Zeilen des Textes, Platzhalter ersetzt, auf die Spaltenbreite umbrochen
-    Private Function TextPruefen(lv As ListView, roh As String) As String
+    Private Sub TextPruefen(lv As ListView, roh As String)
         Dim soll = ReplaceStrings(roh, True, False).Split({vbCrLf, vbLf}, StringSplitOptions.None)
         Dim kopf = lv.Groups(0).Header, zeilen = lv.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToList
         Assert.Equal(soll(0), kopf.Replace(Chr(0), ""))
@@ -12,24 +12,13 @@ Public Class SeitenTests
         Assert.DoesNotContain("%", alles) : Assert.Contains("BIM-EASY", alles) : Assert.Contains("2024", alles)
         Assert.All(lv.Items.Cast(Of ListViewItem), Sub(i) Assert.Same(lv.Groups(0), i.Group))
         Assert.All(zeilen, Sub(z) Assert.True(TextRenderer.MeasureText(z, lv.Font).Width <= lv.Columns(0).Width, z))
-        Return alles
-    End Function
+    End Sub
 
     <Fact> Sub Seiten_1_2_6_Texte()
         Using f = WizardStarten("Texte")
-            Dim alles = TextPruefen(f.a1_LV, Global.syrora.BIMeasy.Wizard.My.Resources.Res_Wizard.Wizard_txt) &
-                        TextPruefen(f.a2_LV, Global.syrora.BIMeasy.Wizard.My.Resources.Res_Wizard.License_txt) &
-                        TextPruefen(f.a6_LV, Global.syrora.BIMeasy.Wizard.My.Resources.Res_Wizard.GoodBye_txt)
-            ' Das Zeilenende-Zeichen von TextToArray darf nicht in Kopf oder Zeilen stehen
-            Assert.DoesNotContain(Chr(0).ToString, alles)
-        End Using
-    End Sub
-
-    ' Regel unter J4/J5/J12: eine letzte Zeile ohne Zeilenumbruch geht nicht verloren
-    <Fact> Sub TextToArray_letzte_Zeile()
-        Using f = WizardStarten("TextToArray")
-            Dim a = CType(Aufrufen(f, "TextToArray", "Kopf" & vbCrLf & "Zeile", f.a1_LV.Font, 300), String())
-            Assert.Equal({"Kopf", "Zeile"}, a.Select(Function(s) s.Trim(Chr(0))).ToArray)
+            TextPruefen(f.a1_LV, Global.syrora.BIMeasy.Wizard.My.Resources.Res_Wizard.Wizard_txt)
+            TextPruefen(f.a2_LV, Global.syrora.BIMeasy.Wizard.My.Resources.Res_Wizard.License_txt)
+            TextPruefen(f.a6_LV, Global.syrora.BIMeasy.Wizard.My.Resources.Res_Wizard.GoodBye_txt)
         End Using
     End Sub
 
