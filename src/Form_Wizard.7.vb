@@ -342,7 +342,7 @@ Partial Public Class Form_Wizard
 
     Private Function IsInsideFolder(ByVal nPfad As String, ByVal nBasis As String) As Boolean
         Try
-            Dim Basis As String = System.IO.Path.GetFullPath(nBasis).TrimEnd("\"c) & "\"
+            Dim Basis As String = System.IO.Path.GetFullPath(nBasis).TrimEnd("\"c, "/"c) & System.IO.Path.DirectorySeparatorChar
             Return System.IO.Path.GetFullPath(nPfad).StartsWith(Basis, StringComparison.OrdinalIgnoreCase)
         Catch
             Return False
