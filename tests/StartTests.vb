@@ -1,6 +1,6 @@
 Imports System.Diagnostics
 
-' Start des gebauten Programms (J1), Allplan-Pfade (J2), Prüfungen beim Anzeigen (J3), Settings.txt (J13), Kopf ziehen (J15)
+' Start des gebauten Programms (J1), Allplan-Pfade (J2), Prüfungen beim Anzeigen (J3), Settings.txt (J13), Links und Hilfe (J14), Kopf ziehen (J15)
 Public Class StartTests
     Private Shared ReadOnly Exe As String = Path.Combine(Path.GetDirectoryName(GetType(StartTests).Assembly.Location),
                                                          "..", "..", "..", "..", "src", "bin", "Release", "net48", "syroraBIMeasyWizard.exe")
@@ -105,12 +105,34 @@ Public Class StartTests
     End Sub
 
     <Fact> Sub J13_Adr1_schreibtSettings()
-        Dim f = WizardStarten("j13")
+        Dim f = WizardStarten("SETUP_j13")
         Try
             Aufrufen(f, "Adr1_Click", f.Adr1, EventArgs.Empty)
             Dim t = File.ReadAllLines(PfadTmp & "/Settings.txt", Text.Encoding.Unicode)
             Assert.Contains("Allpl_PathNet:" & Space(19) & CAD & "/Netz", t)
             Assert.Contains("%STD%:" & Space(27) & CAD & "/Netz\Std", t)
+            Assert.True(Geoeffnet("SETUP_j13/Settings.txt"))
+        Finally
+            f.Close()
+        End Try
+    End Sub
+
+    ' Der Öffner des Stand-ins hat das Ziel bekommen (stubs/bin/xdg-open schreibt es ins Log)
+    Private Function Geoeffnet(ByVal Ziel As String) As Boolean
+        Dim Log = Path.GetTempPath & "xdg-open.log"
+        Return Warten(Function() File.Exists(Log) AndAlso File.ReadAllText(Log).Contains(Ziel), 10)
+    End Function
+
+    <Fact> Sub J14_Links_und_Hilfe_erreichenOeffner()
+        Dim f = WizardStarten("SETUP_j14")
+        Try
+            File.WriteAllBytes(PfadTmp & "\Help.pdf", CType(Global.syrora.BIMeasy.Wizard.My.Resources.Res_Wizard.ResourceManager.GetObject("Help_pdf"), Byte()))
+            Aufrufen(f, "Adr11_Click", f.Adr11, EventArgs.Empty)
+            Aufrufen(f, "Adr31_Click", f.Adr31, EventArgs.Empty)
+            Aufrufen(f, "But_help_Click", f.But_help, EventArgs.Empty)
+            Assert.True(Geoeffnet("mailto:mail@partner.example"))
+            Assert.True(Geoeffnet("https://www.vendor.example"))
+            Assert.True(Geoeffnet("SETUP_j14/Help.pdf"))
         Finally
             f.Close()
         End Try
