@@ -36,6 +36,21 @@ Module Hilfen
         f.Show() : Application.DoEvents()
         Return f
     End Function
+
+    ' Wartet höchstens Sekunden, bis die Bedingung gilt
+    Function Warten(ByVal Bedingung As Func(Of Boolean), ByVal Sekunden As Double) As Boolean
+        Dim Ende = Now.AddSeconds(Sekunden)
+        Do Until Bedingung() OrElse Now > Ende
+            Threading.Thread.Sleep(100) : Application.DoEvents()
+        Loop
+        Return Bedingung()
+    End Function
+
+    ' Der Öffner des Stand-ins hat das Ziel bekommen (stubs/bin/xdg-open schreibt es ins Log)
+    Function Geoeffnet(ByVal Ziel As String) As Boolean
+        Dim Log = Path.GetTempPath & "xdg-open.log"
+        Return Warten(Function() File.Exists(Log) AndAlso File.ReadAllText(Log).Contains(Ziel), 10)
+    End Function
 End Module
 
 ' Schließt Meldungsfenster (MsgBox), sobald sie erscheinen, und merkt sich ihre Texte

@@ -126,6 +126,9 @@ Public Class SeitenTests
                         Assert.Equal(soll(r), c.Tag) : Assert.Equal(soll(r), f.ToolTip1.GetToolTip(c))
                     Next
                     Assert.Equal(Not mitLG, f.a3_LGweb.Visible)
+                    ' Klick auf ein Ordnersymbol übergibt den Ordner dem Öffner
+                    Aufrufen(f, "a3_FolderFolder_MouseClick", f.a3_LV.GetEmbeddedControl(1, 2), New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0))
+                    Assert.True(Geoeffnet(Allpl_PathNet))
                 End Using
             Next
         Finally

@@ -20,15 +20,6 @@ Public Class StartTests
         Return String.CompareOrdinal(iniWin.WertLesen("Settings", "SetupDate", "", 1024), Beginn) >= 0
     End Function
 
-    ' Wartet höchstens Sekunden, bis die Bedingung gilt
-    Private Function Warten(ByVal Bedingung As Func(Of Boolean), ByVal Sekunden As Double) As Boolean
-        Dim Ende = Now.AddSeconds(Sekunden)
-        Do Until Bedingung() OrElse Now > Ende
-            Threading.Thread.Sleep(100) : Application.DoEvents()
-        Loop
-        Return Bedingung()
-    End Function
-
     <Fact> Sub J1_Start_packtAus_und_zeigtWizard()
         Dim Tmp = TestOrdner("j1"), Beginn = Now.ToString("yyyy-MM-dd - HH:mm:ss")
         ' Eine alte Sperrdatei löscht erst Form_Wizard_Shown: Zeichen, dass der Wizard angezeigt wird
@@ -116,12 +107,6 @@ Public Class StartTests
             f.Close()
         End Try
     End Sub
-
-    ' Der Öffner des Stand-ins hat das Ziel bekommen (stubs/bin/xdg-open schreibt es ins Log)
-    Private Function Geoeffnet(ByVal Ziel As String) As Boolean
-        Dim Log = Path.GetTempPath & "xdg-open.log"
-        Return Warten(Function() File.Exists(Log) AndAlso File.ReadAllText(Log).Contains(Ziel), 10)
-    End Function
 
     <Fact> Sub J14_Links_und_Hilfe_erreichenOeffner()
         Dim f = WizardStarten("SETUP_j14")
