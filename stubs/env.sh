@@ -8,6 +8,6 @@ export windir=$CAD_ROOT/Windows MONO_IOMAP=all PATH=$STUBS/bin:$PATH
 # vor mono setzen: LD_PRELOAD=$OEFFNER (siehe stubs/mono/opener.c)
 export OEFFNER=$STUBS/mono/libopener.so
 if [ -z "$DISPLAY" ]; then
-    [ -e /tmp/.X11-unix/X99 ] || { Xvfb :99 -screen 0 1280x1024x24 >/dev/null 2>&1 & sleep 2; }
+    pgrep -f "Xvfb :99" >/dev/null || { Xvfb :99 -screen 0 1280x1024x24 >/dev/null 2>&1 & sleep 2; }
     export DISPLAY=:99
 fi
