@@ -8,6 +8,7 @@ Friend Class ListViewEx
     Public Sub AddEmbeddedControl(ByVal ctrl As Control, ByVal col As Integer, ByVal row As Integer)
         Zellen(ctrl) = New Point(col, row)
         If Not Controls.Contains(ctrl) Then Controls.Add(ctrl)
+        ctrl.Visible = True
         Anordnen()
     End Sub
 
@@ -27,15 +28,16 @@ Friend Class ListViewEx
     ' Mono führt Kopf und Bildlaufleisten als Kind-Controls, die Zeilen liegen in item_control
     Private Shared ReadOnly MonoZeilen As Reflection.FieldInfo = GetType(ListView).GetField("item_control", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
 
-    ' Jedes Control über seine Zelle legen, nur ganz sichtbare Zellen zeigen
+    ' Jedes Control über seine Zelle legen; nicht ganz sichtbare Zellen über den Rand schieben,
+    ' denn ein wieder sichtbar gesetztes Control liegt unter Mono hinter den Zeilen
     Private Sub Anordnen()
         Dim Bereich = If(MonoZeilen Is Nothing, ClientRectangle, CType(MonoZeilen.GetValue(Me), Control).Bounds)
         For Each z In Zellen
             If z.Value.Y < Items.Count AndAlso z.Value.X < Items(z.Value.Y).SubItems.Count Then
                 Dim r = Items(z.Value.Y).SubItems(z.Value.X).Bounds
                 r.Width = Columns(z.Value.X).Width ' Spalte 0 liefert sonst die ganze Zeile
+                If Not Bereich.Contains(r) Then r.Y = -r.Height
                 If z.Key.Bounds <> r Then z.Key.Bounds = r
-                If z.Key.Visible <> Bereich.Contains(r) Then z.Key.Visible = Bereich.Contains(r)
             End If
         Next
     End Sub

@@ -159,7 +159,7 @@ Public Class SeitenTests
             ' Bildlauf weg und zurück (vorher ausstehendes Neuzeichnen abarbeiten)
             lv.Refresh() : Application.DoEvents()
             Dim oben = lv.Items(2).Bounds.Top
-            lv.EnsureVisible(39) : Ueber(0, 2) : Assert.NotEqual(oben, lv.Items(2).Bounds.Top) : Assert.False(pb.Visible)
+            lv.EnsureVisible(39) : Application.DoEvents() : Assert.NotEqual(oben, lv.Items(2).Bounds.Top) : Assert.True(pb.Bottom <= 0)
             lv.TopItem = lv.Items(0) : Ueber(0, 2) : Assert.True(pb.Visible)
             ' Erneut hinzugefügt wandert es in die neue Zelle; Spaltenbreite ändern
             lv.AddEmbeddedControl(pb, 4, 5) : Ueber(4, 5) : Assert.Null(lv.GetEmbeddedControl(0, 2))
