@@ -1,6 +1,8 @@
 Imports System.Reflection
 
+Namespace BIMeasy.Extensions
 Module ExtensionMethods
+    <System.Runtime.CompilerServices.Extension>
     Public Sub DoubleBuffered(dgv As System.Windows.Forms.ListView, ByVal setting As Boolean)
         Dim dgvType As Type = dgv.[GetType]()
         Dim pi = dgvType.GetProperty("DoubleBuffered", BindingFlags.Instance Or BindingFlags.NonPublic)
@@ -8,3 +10,4 @@ Module ExtensionMethods
 
     End Sub
 End Module
+End Namespace

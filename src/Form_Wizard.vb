@@ -45,12 +45,12 @@ Partial Public Class Form_Wizard
     Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
     Friend WithEvents a3_Pan As System.Windows.Forms.Panel
     Friend WithEvents ImageList1 As System.Windows.Forms.ImageList
-    Friend WithEvents a3_LV As BIMeasy.Wizard.ListViewEmbeddedControls.ListViewEx
-    Friend WithEvents a2_LV As BIMeasy.Wizard.ListViewEmbeddedControls.ListViewEx
-    Friend WithEvents a1_LV As BIMeasy.Wizard.ListViewEmbeddedControls.ListViewEx
+    Friend WithEvents a3_LV As syrora.BIMeasy.Wizard.ListViewEmbeddedControls.ListViewEx
+    Friend WithEvents a2_LV As syrora.BIMeasy.Wizard.ListViewEmbeddedControls.ListViewEx
+    Friend WithEvents a1_LV As syrora.BIMeasy.Wizard.ListViewEmbeddedControls.ListViewEx
     Friend WithEvents FormHeader As System.Windows.Forms.Label
     Friend WithEvents a4_Pan As System.Windows.Forms.Panel
-    Friend WithEvents a4_LV As BIMeasy.Wizard.ListViewEmbeddedControls.ListViewEx
+    Friend WithEvents a4_LV As syrora.BIMeasy.Wizard.ListViewEmbeddedControls.ListViewEx
     Friend WithEvents a2_Linie As System.Windows.Forms.PictureBox
     Friend WithEvents a4_Linie As System.Windows.Forms.PictureBox
     Friend WithEvents FTPBackground As System.ComponentModel.BackgroundWorker
@@ -67,8 +67,8 @@ Partial Public Class Form_Wizard
     Friend WithEvents A5_MainLabel As System.Windows.Forms.Label
     Friend WithEvents a3_SN As System.Windows.Forms.TextBox
     Friend WithEvents a6_Pan As System.Windows.Forms.Panel
-    Friend WithEvents A5_error As BIMeasy.Wizard.ListViewEmbeddedControls.ListViewEx
-    Friend WithEvents a6_LV As BIMeasy.Wizard.ListViewEmbeddedControls.ListViewEx
+    Friend WithEvents A5_error As syrora.BIMeasy.Wizard.ListViewEmbeddedControls.ListViewEx
+    Friend WithEvents a6_LV As syrora.BIMeasy.Wizard.ListViewEmbeddedControls.ListViewEx
     Friend WithEvents UninstallFiles As System.Windows.Forms.ListBox
     Friend WithEvents A4_Changer As System.Windows.Forms.PictureBox
     Friend WithEvents But_Proxy As System.Windows.Forms.Button

@@ -1,5 +1,63 @@
+Namespace ListViewEmbeddedControls
 Friend Class ListViewEx
-    Inherits System.ComponentModel.Component
+    Inherits System.Windows.Forms.ListView
+
+    ' Eingebettete Controls mit ihrer Zelle (X = Spalte, Y = Zeile)
+    Private Zellen As New Dictionary(Of Control, Point)
+
+    Public Sub AddEmbeddedControl(ByVal ctrl As Control, ByVal col As Integer, ByVal row As Integer)
+        Zellen(ctrl) = New Point(col, row)
+        If Not Controls.Contains(ctrl) Then Controls.Add(ctrl)
+        ctrl.Visible = True
+        Anordnen()
+    End Sub
+
+    Public Function GetEmbeddedControl(ByVal col As Integer, ByVal row As Integer) As Control
+        Return Zellen.FirstOrDefault(Function(z) z.Value = New Point(col, row)).Key
+    End Function
+
+    Public Sub RemoveEmbeddedControl(ByVal ctrl As Control)
+        If ctrl IsNot Nothing AndAlso Zellen.Remove(ctrl) Then Controls.Remove(ctrl)
+    End Sub
+
+    Public Sub RemoveAllEmbeddedControls()
+        For Each c In Zellen.Keys : Controls.Remove(c) : Next
+        Zellen.Clear()
+    End Sub
+
+    ' Mono führt Kopf und Bildlaufleisten als Kind-Controls, die Zeilen liegen in item_control
+    Private Shared ReadOnly MonoZeilen As Reflection.FieldInfo = GetType(ListView).GetField("item_control", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+
+    ' Jedes Control über seine Zelle legen; nicht ganz sichtbare Zellen über den Rand schieben,
+    ' denn ein wieder sichtbar gesetztes Control liegt unter Mono hinter den Zeilen
+    Private Sub Anordnen()
+        Dim Bereich = If(MonoZeilen Is Nothing, ClientRectangle, CType(MonoZeilen.GetValue(Me), Control).Bounds)
+        For Each z In Zellen
+            If z.Value.Y < Items.Count AndAlso z.Value.X < Items(z.Value.Y).SubItems.Count Then
+                Dim r = Items(z.Value.Y).SubItems(z.Value.X).Bounds
+                r.Width = Columns(z.Value.X).Width ' Spalte 0 liefert sonst die ganze Zeile
+                If Not Bereich.Contains(r) Then r.Y = -r.Height
+                If z.Key.Bounds <> r Then z.Key.Bounds = r
+            End If
+        Next
+    End Sub
+
+    Protected Overrides Sub OnColumnWidthChanged(ByVal e As ColumnWidthChangedEventArgs)
+        MyBase.OnColumnWidthChanged(e) : Anordnen()
+    End Sub
+
+    Protected Overrides Sub OnResize(ByVal e As EventArgs)
+        MyBase.OnResize(e) : Anordnen()
+    End Sub
+
+    ' Scrollen (Leiste, Rad, Tasten) und Neuzeichnen: Mono meldet das Scrollen vorher, also danach anordnen
+    Protected Overrides Sub WndProc(ByRef m As Message)
+        MyBase.WndProc(m)
+        Select Case m.Msg
+            Case &HF, &H100, &H114, &H115, &H20A
+                If Zellen.Count > 0 AndAlso IsHandleCreated Then BeginInvoke(New MethodInvoker(AddressOf Anordnen))
+        End Select
+    End Sub
 
     #Region " Component-Designer-Generierter Code "
 
@@ -48,3 +106,4 @@ Friend Class ListViewEx
     #End Region
 
 End Class
+End Namespace

@@ -1,0 +1,3 @@
+' Startbild mit Fortschritt, von Modul_Start.main gezeigt und geschlossen
+Public Class Form_Extract
+End Class
