@@ -9,6 +9,7 @@ Friend Class ListViewEx
         Zellen(ctrl) = New Point(col, row)
         If Not Controls.Contains(ctrl) Then Controls.Add(ctrl)
         ctrl.Visible = True
+        NachVorn = True
         Anordnen()
     End Sub
 
@@ -25,6 +26,9 @@ Friend Class ListViewEx
         Zellen.Clear()
     End Sub
 
+    ' Mono legt die Zeilenfläche beim Einblenden und Füllen über die Controls: danach wieder nach vorn
+    Private NachVorn As Boolean
+
     ' Mono führt Kopf und Bildlaufleisten als Kind-Controls, die Zeilen liegen in item_control
     Private Shared ReadOnly MonoZeilen As Reflection.FieldInfo = GetType(ListView).GetField("item_control", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
 
@@ -40,6 +44,10 @@ Friend Class ListViewEx
                 If z.Key.Bounds <> r Then z.Key.Bounds = r
             End If
         Next
+        If NachVorn AndAlso Visible Then
+            NachVorn = False
+            For Each c In Zellen.Keys : c.SendToBack() : Next
+        End If
     End Sub
 
     Protected Overrides Sub OnColumnWidthChanged(ByVal e As ColumnWidthChangedEventArgs)
@@ -48,6 +56,10 @@ Friend Class ListViewEx
 
     Protected Overrides Sub OnResize(ByVal e As EventArgs)
         MyBase.OnResize(e) : Anordnen()
+    End Sub
+
+    Protected Overrides Sub OnVisibleChanged(ByVal e As EventArgs)
+        MyBase.OnVisibleChanged(e) : NachVorn = True
     End Sub
 
     ' Scrollen (Leiste, Rad, Tasten) und Neuzeichnen: Mono meldet das Scrollen vorher, also danach anordnen
