@@ -62,7 +62,7 @@ Friend Class ListViewEx
         MyBase.OnVisibleChanged(e) : NachVorn = True
     End Sub
 
-    ' Scrollen (Leiste, Rad, Tasten) und Neuzeichnen: Mono meldet das Scrollen vorher, also danach anordnen
+    ' Scrollen (Leiste, Rad, Tasten) und Neuzeichnen, danach anordnen; unter Mono zählt hier das Neuzeichnen
     Protected Overrides Sub WndProc(ByRef m As Message)
         MyBase.WndProc(m)
         Select Case m.Msg
@@ -88,7 +88,7 @@ Friend Class ListViewEx
 
         'Dieser Aufruf ist für den Komponenten-Designer erforderlich.
         InitializeComponent()
-        ' Mono: die Bildlaufleisten sind eigene Controls, ihr Scrollen erreicht WndProc nicht
+        ' Mono: die Bildlaufleisten sind eigene Controls, jeder Bildlauf (auch EnsureVisible, TopItem) ändert ihren Wert
         For Each n In {"v_scroll", "h_scroll"}
             Dim sb = GetType(ListView).GetField(n, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
             If sb IsNot Nothing Then AddHandler CType(sb.GetValue(Me), ScrollBar).ValueChanged, Sub() Anordnen()
