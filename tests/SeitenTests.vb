@@ -127,8 +127,8 @@ Public Class SeitenTests
                     Next
                     Assert.Equal(Not mitLG, f.a3_LGweb.Visible)
                     ' Klick auf ein Ordnersymbol übergibt den Ordner dem Öffner
-                    Aufrufen(f, "a3_FolderFolder_MouseClick", f.a3_LV.GetEmbeddedControl(1, 2), New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0))
-                    Assert.True(Geoeffnet(Allpl_PathNet))
+                    Aufrufen(f, "a3_FolderFolder_MouseClick", f.a3_LV.GetEmbeddedControl(1, 0), New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0))
+                    Assert.True(Geoeffnet(soll(0).Replace("\", "/")))
                 End Using
             Next
         Finally

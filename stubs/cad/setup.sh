@@ -11,6 +11,7 @@ ini() { mkdir -p "$(dirname "$1")"; { printf '\xff\xfe'; printf '%s\n' "$2" | se
 mkdir -p "$R"/{Programm/Prg,ProgramData/Etc,Netz/{Std,Prj/Beispielprojekt.prj,Net},Daten,ListenGenerator/Daten,GAEB}
 # Windows kennt keine Gross-/Kleinschreibung: Schreibweisen des Codes als Links
 ln -sfn Etc "$R/ProgramData/etc"; ln -sfn Etc "$R/ProgramData/ETC"; ln -sfn Std "$R/Netz/STD"
+ln -sfn Prg "$R/Programm/PRG"; ln -sfn Prg "$R/Programm/prg"
 install -m 755 "$S/prjtool.sh" "$R/Programm/Prg/prjtool.exe"
 sed "s|@NETZ@|$R/Netz|" "$S/NetManager.xml" > "$R/ProgramData/Etc/NetManager.xml"
 cp "$S/Project.Dat.xml" "$R/Netz/Prj/"
