@@ -119,9 +119,9 @@ Partial Public Class Form_Wizard
             For i = 1 To nText.Length
                 If Mid(nText, i, 1) = Chr(0) Then
                     If UmbruchText = "" Then
-                        UmbruchText = Strings.Left(nText, i)
+                        UmbruchText = Strings.Left(nText, i - 1)
                     Else
-                        UmbruchText &= vbCrLf & Strings.Left(nText, i)
+                        UmbruchText &= vbCrLf & Strings.Left(nText, i - 1)
                     End If
                     nText = Strings.Right(nText, nText.Length - i)
                     GoTo LBL_nextLine
@@ -129,6 +129,9 @@ Partial Public Class Form_Wizard
                 If Mid(nText, i, 1) = " " Then LastSpace = i
                 TextSize.Text = Strings.Left(nText, i)
                 If TextSize.Width > nWidth Then
+                    ' A word without a space before it on the line is broken before the character
+                    ' that no longer fits.
+                    If LastSpace = 0 Then nText = Strings.Left(nText, i - 1) & " " & Mid(nText, i) : LastSpace = i
                     If UmbruchText = "" Then
                         UmbruchText = Strings.Left(nText, LastSpace - 1)
                     Else
@@ -138,6 +141,8 @@ Partial Public Class Form_Wizard
                     GoTo LBL_nextLine
                 End If
             Next
+            ' The rest fits on one line and ends without a break.
+            If nText <> "" Then UmbruchText &= If(UmbruchText = "", "", vbCrLf) & nText
             Exit Do
 LBL_nextLine:
         Loop

@@ -19,6 +19,13 @@ Public Class SeitenTests
             TextPruefen(f.a1_LV, Global.syrora.BIMeasy.Wizard.My.Resources.Res_Wizard.Wizard_txt)
             TextPruefen(f.a2_LV, Global.syrora.BIMeasy.Wizard.My.Resources.Res_Wizard.License_txt)
             TextPruefen(f.a6_LV, Global.syrora.BIMeasy.Wizard.My.Resources.Res_Wizard.GoodBye_txt)
+            ' Ohne Umbruch am Ende; ein Wort breiter als die Spalte (in einem Thread, der ohne Ende liefe)
+            Assert.Equal({"kurz"}, Aufrufen(f, "TextToArray", "kurz", f.Font, 500))
+            Dim Wort = "Donaudampfschifffahrtsgesellschaft", Teile As String() = Nothing
+            Dim t As New Threading.Thread(Sub() Teile = CType(Aufrufen(f, "TextToArray", Wort, f.Font, 60), String())) With {.IsBackground = True}
+            t.Start()
+            Assert.True(t.Join(10000))
+            Assert.True(Teile.Length > 1) : Assert.Equal(Wort, String.Concat(Teile))
         End Using
     End Sub
 
