@@ -134,7 +134,9 @@ Partial Public Class Form_Wizard
 
                             For i = 0 To UBound(String_Content)
                                 Dim Content As String = ReplaceStrings(String_Content(i).ToString.Trim, True, True)
-                                If Trim(Content) <> "" Then
+                                ' Only a path inside the folder of its own leading placeholder counts, as for the extracted files.
+                                Dim Ordner As String = Split(String_Content(i).Trim, "\")(0)
+                                If Trim(Content) <> "" AndAlso ReplaceStrings(Ordner, True, True) <> Ordner AndAlso IsInsideFolder(Content, ReplaceStrings(Ordner, True, True)) Then
                                     If System.IO.File.Exists(Content) Then
                                         FO.MoveToRecycleBin(Content)
                                         Debug.Print(Content & ": " & System.IO.File.Exists(Content).ToString)
@@ -196,7 +198,7 @@ Partial Public Class Form_Wizard
                                         ZielZulaessig = NewPath2(0).ToString = "ok" AndAlso IsInsideFolder(NewPath2(4).ToString, NewZIPPfad)
 
                                         If ZielZulaessig Then
-                                            ZipServer.ZipExtractFile(ArchivName, "", NewPath2(4).ToString, newValue)
+                                            If ZipServer.ZipExtractFile(ArchivName, "", NewPath2(4).ToString, newValue) < 0 Then FehlerAnzeigen(Archiv, NewPath2(4).ToString, "errorZIP")
                                         End If
 
                                         Dim PSZulaessig As Boolean = False
@@ -251,8 +253,9 @@ Partial Public Class Form_Wizard
                                             End If
                                             PS_File = PfadTmp & "\" & lcPS
                                             PS_File_Out = Allpl_PathNet & "\Std\" & Strings.Left(SheetNo, 3) & Format(Pos, "00000") & ".deu"
+                                            Err.Clear()
                                             System.IO.File.Copy(PS_File, PS_File_Out, True)
-                                            System.IO.File.Delete(PfadTmp & "\" & lcPS)
+                                            If Err.Number <> 0 Then FehlerAnzeigen(Archiv, PS_File_Out, "errorCopy") Else System.IO.File.Delete(PfadTmp & "\" & lcPS)
                                         End If
                                     End If
                                 End If
@@ -282,7 +285,9 @@ Partial Public Class Form_Wizard
 
                             For i = 0 To UBound(String_Content)
                                 Dim Content As String = ReplaceStrings(String_Content(i).ToString.Trim, True, True)
-                                If Trim(Content) <> "" Then
+                                ' Only a path inside the folder of its own leading placeholder counts, as for the extracted files.
+                                Dim Ordner As String = Split(String_Content(i).Trim, "\")(0)
+                                If Trim(Content) <> "" AndAlso ReplaceStrings(Ordner, True, True) <> Ordner AndAlso IsInsideFolder(Content, ReplaceStrings(Ordner, True, True)) Then
                                     If System.IO.File.Exists(Content) Then
                                         Attr = System.IO.File.GetAttributes(Content)
                                         If System.IO.FileAttributes.Hidden <> (Attr And System.IO.FileAttributes.Hidden) Then
