@@ -378,6 +378,9 @@ Partial Public Class Form_Wizard
                                 SummeBerechnen()
                                 Sperren(False)
                                 Exit For
+                            ElseIf updateLaden = False Then
+                                ' The same holds for a download that broke off; the next file is tried.
+                                If System.IO.File.Exists(PfadTmp & "\" & .Items(i1).Tag.ToString) Then System.IO.File.Delete(PfadTmp & "\" & .Items(i1).Tag.ToString)
                             Else
                                 .Items(i1).SubItems(6).ForeColor = Color.Green
                                 .Refresh()
@@ -389,7 +392,9 @@ Partial Public Class Form_Wizard
             'FTP Disconnect 
             loesch = sFTPServer.sFTPdisconnect(logfile)
         Else
+            ' The running download ends, tidies up and unlocks the form itself.
             But_Fokus.Tag = "cancel"
+            Exit Sub
         End If
         A4_PBgesamt.Visible = False
         ' With an empty list this raises an error, which On Error Resume Next skips.

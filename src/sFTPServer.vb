@@ -76,7 +76,7 @@ Module sFTPServer
             End If
         Catch ex As Exception
         Finally
-            If nLogFile.Trim <> "" Then _WriteRead.txt_WriteAll(nLogFile, sFTPlog(sFTP.LastErrorText).Replace(sftp_Username, "*").Replace(sftp_Password, "*"), True, True)
+            If nLogFile.Trim <> "" Then _WriteRead.txt_WriteAll(nLogFile, Replace(Replace(sFTPlog(sFTP.LastErrorText), sftp_Username, "*"), sftp_Password, "*"), True, True)
         End Try
         Return nSuccess
     End Function
@@ -205,7 +205,7 @@ Module sFTPServer
                 ProgressAll.AddValue(CSng(ProgressAll.Tag))
             End If
             Application.DoEvents()
-            If CancelButton.Tag.ToString = "cancel" Then
+            If Not IsNothing(CancelButton) AndAlso CStr(CancelButton.Tag) = "cancel" Then
                 sFTP.AbortCurrent = True
             End If
         End If
