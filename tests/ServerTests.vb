@@ -119,6 +119,15 @@ Public Class ServerTests
         Assert.False(File.Exists(PfadTmp & "/web0001.zip"))
         Assert.False(File.Exists(PfadTmp & "/web0002.zip"))
         Assert.Equal(Summe, CLng(f.a4_Summe.Tag))
+        ' Verbindung bricht während der ersten Datei ab: keine Teildatei bleibt als vollständig liegen
+        Dim Trennen As PaintEventHandler = Sub()
+                                               If File.Exists(PfadTmp & "/web0001.zip") Then sFTPServer.sFTPdisconnect()
+                                           End Sub
+        AddHandler f.a4_PBrow.Paint, Trennen
+        Aufrufen(f, "a4_Download_Click", f.a4_Download, EventArgs.Empty)
+        RemoveHandler f.a4_PBrow.Paint, Trennen
+        Assert.False(File.Exists(PfadTmp & "/web0001.zip"))
+        Assert.Equal(Summe, CLng(f.a4_Summe.Tag))
         ' Vollständig
         Aufrufen(f, "a4_Download_Click", f.a4_Download, EventArgs.Empty)
         For Each n In {"web0001.zip", "web0002.zip"}
@@ -136,16 +145,19 @@ Public Class ServerTests
         Dim Std = Cad & "/Netz/Std", Etc = Cad & "/ProgramData/Etc", Prj = Cad & "/Netz/Prj/T3Projekt.prj"
         Dim Ini = Etc & "/" & ProduktName & "." & ProgrammVersion, Deu = Std & "/ps000000.deu"
         Dim Korb = If(Environment.GetEnvironmentVariable("XDG_DATA_HOME"), Environment.GetFolderPath(Environment.SpecialFolder.UserProfile) & "/.local/share") & "/Trash/"
-        Dim Alt = "Alt" & Guid.NewGuid.ToString("N") & ".txt", IniAlt = File.ReadAllBytes(Ini)
+        Dim Alt = "Alt" & Guid.NewGuid.ToString("N") & ".txt", IniAlt = File.ReadAllBytes(Ini), Aussen = Cad & "/" & Alt
         Dim DeuAlt = If(File.Exists(Deu), File.ReadAllBytes(Deu), Nothing), Vorher = Directory.GetFiles(Std, "ps*.deu")
-        Directory.CreateDirectory(Std & "/T3") : File.WriteAllText(Std & "/T3/" & Alt, "alt")
+        Directory.CreateDirectory(Std & "/T3") : File.WriteAllText(Std & "/T3/" & Alt, "alt") : File.WriteAllText(Aussen, "aussen")
+        ' Ein Ordner steht dem Ziel einer Datei im Weg
+        Directory.CreateDirectory(Std & "/T3/Gesperrt.txt")
         Dim Zip = PfadTmp & "/web0001.zip"
-        Archiv(Zip, "Del.txt|%STD%\T3\" & Alt, "Hide.txt|%STD%\T3\Intern.txt", "STD/T3/Intern.txt|Intern", "ETC/T3/Einstellungen.txt|Einstellungen",
+        Archiv(Zip, "Del.txt|%STD%\T3\" & Alt & vbCrLf & "%STD%\..\..\" & Alt, "Hide.txt|%STD%\T3\Intern.txt", "STD/T3/Intern.txt|Intern", "STD/T3/Gesperrt.txt|x", "ETC/T3/Einstellungen.txt|Einstellungen",
                "prj/T3Projekt.prj/Bauwerk.txt|Musterbau", "STD/ps000000.T3Blatt|Blatt")
         Try
             Aufrufen(f, "A5_Kopieren_Click", Nothing, EventArgs.Empty)
             Assert.Empty(m.Texte)
-            Assert.Equal(0, f.A5_error.Items.Count)
+            Assert.EndsWith("Gesperrt.txt", f.A5_error.Items.Cast(Of ListViewItem).Single.SubItems(1).Text)
+            Assert.True(File.Exists(Aussen))
             Assert.Equal("Intern", File.ReadAllText(Std & "/T3/Intern.txt"))
             Assert.Equal("Einstellungen", File.ReadAllText(Etc & "/T3/Einstellungen.txt"))
             Assert.False(File.Exists(Std & "/T3/" & Alt))
@@ -173,7 +185,7 @@ Public Class ServerTests
             For Each d In {Std & "/T3", Etc & "/T3", Prj}
                 If Directory.Exists(d) Then Directory.Delete(d, True)
             Next
-            File.Delete(Korb & "files/" & Alt) : File.Delete(Korb & "info/" & Alt & ".trashinfo")
+            File.Delete(Korb & "files/" & Alt) : File.Delete(Korb & "info/" & Alt & ".trashinfo") : File.Delete(Aussen)
         End Try
     End Sub
 
@@ -184,5 +196,12 @@ Public Class ServerTests
         sFTPServer.sFTPdisconnect()
         Assert.False(sFTPServer.sFTPconnect(sFTPhost, sFTPport, sFTPuser, "falsch", 0, "", "", "", ""))
         Assert.False(sFTPServer.sFTPconnect("127.0.0.1", 1, sFTPuser, sFTPpwd, 0, "", "", "", ""))
+        ' Mit Log und leerem Passwort; Download ohne Abbruch-Control
+        Dim Ordner = TestOrdner("sftp")
+        Assert.False(sFTPServer.sFTPconnect(sFTPhost, sFTPport, sFTPuser, "", 0, "", "", "", "", Ordner & "/FTPlog.txt"))
+        Assert.True(sFTPServer.sFTPconnect(sFTPhost, sFTPport, sFTPuser, sFTPpwd, 0, "", "", "", ""))
+        Assert.True(sFTPServer.sFTPdonwload(sFTPfolder & "web0001.zip", Ordner & "/web0001.zip", Color.Red, New ProgressBarEX, Nothing, Nothing))
+        Assert.Equal(File.ReadAllBytes(Path.Combine(Server, "web0001.zip")), File.ReadAllBytes(Ordner & "/web0001.zip"))
+        sFTPServer.sFTPdisconnect()
     End Sub
 End Class
