@@ -46,6 +46,7 @@ Partial Public Class Form_Wizard
         e.Graphics.DrawLine(Linie2, 0, 0, 0, Me.Height) ' links senkrecht-rechts
         ' Width - 1 keeps the right edge inside the form, matching the bottom line.
         e.Graphics.DrawLine(Linie2, Me.Width - 1, 0, Me.Width - 1, Me.Height) 'rechts senkrecht-rechts
+        canvas.Dispose() : Linie2.Dispose()
     End Sub
 
 End Class

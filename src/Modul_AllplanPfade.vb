@@ -329,6 +329,8 @@ Module Modul_AllplanPfade
             End If
         Catch ex As Exception
             Return 0
+        Finally
+            If lReader IsNot Nothing Then lReader.Close()
         End Try
     End Function
 
@@ -518,12 +520,12 @@ Module Modul_AllplanPfade
 
     ''' <summary>
     ''' Each frame with a line number overwrites the text, so the last such frame in the trace is
-    ''' reported. Without line information the result is "" and the message is lost.
+    ''' reported. Without line information the result is the message alone.
     ''' </summary>
     Private Function AllplanDefaultError(ByVal ex As Exception) As String
         On Error Resume Next
 
-        AllplanDefaultError = ""
+        AllplanDefaultError = ControlChars.NewLine & ControlChars.NewLine & ex.Message
         Dim trace As New System.Diagnostics.StackTrace(ex, True)
 
         For Each frame As System.Diagnostics.StackFrame In trace.GetFrames()

@@ -532,7 +532,7 @@ L0:
         End If
     End Function
 
-    <DllImport("kernel32.dll", CharSet:=CharSet.Auto, SetLastError:=True)>
+    <DllImport("kernel32.dll", CharSet:=CharSet.Ansi, SetLastError:=True)>
     Public Function LoadLibrary(<[In]><MarshalAs(UnmanagedType.LPStr)> ByVal lpFileName As String) As IntPtr
 
     End Function
