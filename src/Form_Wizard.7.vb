@@ -135,8 +135,8 @@ Partial Public Class Form_Wizard
                             For i = 0 To UBound(String_Content)
                                 Dim Content As String = ReplaceStrings(String_Content(i).ToString.Trim, True, True)
                                 ' Only a path inside the folder of its own leading placeholder counts, as for the extracted files.
-                                Dim Ordner As String = Split(String_Content(i).Trim, "\")(0)
-                                If Trim(Content) <> "" AndAlso ReplaceStrings(Ordner, True, True) <> Ordner AndAlso IsInsideFolder(Content, ReplaceStrings(Ordner, True, True)) Then
+                                Dim Ordner As String = Split(String_Content(i).Trim, "\")(0), Basis As String = ReplaceStrings(Ordner, True, True)
+                                If Trim(Content) <> "" AndAlso Basis <> Ordner AndAlso IsInsideFolder(Content, Basis) Then
                                     If System.IO.File.Exists(Content) Then
                                         FO.MoveToRecycleBin(Content)
                                         Debug.Print(Content & ": " & System.IO.File.Exists(Content).ToString)
@@ -286,8 +286,8 @@ Partial Public Class Form_Wizard
                             For i = 0 To UBound(String_Content)
                                 Dim Content As String = ReplaceStrings(String_Content(i).ToString.Trim, True, True)
                                 ' Only a path inside the folder of its own leading placeholder counts, as for the extracted files.
-                                Dim Ordner As String = Split(String_Content(i).Trim, "\")(0)
-                                If Trim(Content) <> "" AndAlso ReplaceStrings(Ordner, True, True) <> Ordner AndAlso IsInsideFolder(Content, ReplaceStrings(Ordner, True, True)) Then
+                                Dim Ordner As String = Split(String_Content(i).Trim, "\")(0), Basis As String = ReplaceStrings(Ordner, True, True)
+                                If Trim(Content) <> "" AndAlso Basis <> Ordner AndAlso IsInsideFolder(Content, Basis) Then
                                     If System.IO.File.Exists(Content) Then
                                         Attr = System.IO.File.GetAttributes(Content)
                                         If System.IO.FileAttributes.Hidden <> (Attr And System.IO.FileAttributes.Hidden) Then
