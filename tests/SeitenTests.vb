@@ -5,8 +5,8 @@ Public Class SeitenTests
     Private Sub TextPruefen(lv As ListView, roh As String)
         Dim soll = ReplaceStrings(roh, True, False).Split({vbCrLf, vbLf}, StringSplitOptions.None)
         Dim kopf = lv.Groups(0).Header, zeilen = lv.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToList
-        Assert.Equal(soll(0), kopf.Replace(Chr(0), ""))
-        Dim Woerter = Function(s As String) s.Replace(Chr(0), " ").Split({" "c}, StringSplitOptions.RemoveEmptyEntries)
+        Assert.Equal(soll(0), kopf)
+        Dim Woerter = Function(s As String) s.Split({" "c}, StringSplitOptions.RemoveEmptyEntries)
         Assert.Equal(Woerter(String.Join(" ", soll.Skip(1))), Woerter(String.Join(" ", zeilen)))
         Dim alles = kopf & String.Join(" ", zeilen)
         Assert.DoesNotContain("%", alles) : Assert.Contains("BIM-EASY", alles) : Assert.Contains("2024", alles)
