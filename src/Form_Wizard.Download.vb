@@ -25,7 +25,7 @@ Partial Public Class Form_Wizard
         Dim reqV As Double = 0
         Dim reqV_str As String = ""
         Dim ReqLIC As String = ""
-        Dim ReqStensl As Boolean = False
+        Dim ReqLG As Boolean = False
         Dim ReqGAEB As Boolean = False
         Dim istVDouble As Double = 0.0
         Dim p(29) As String
@@ -33,8 +33,8 @@ Partial Public Class Form_Wizard
         Dim lvsub As System.Windows.Forms.ListViewItem.ListViewSubItem
         Dim grp As ListViewGroup
         Dim idx As Integer
-        Dim Progress As Double
-        Dim SpatialMax As Integer
+        Dim GroesseMB As Double
+        Dim GroesseBytes As Integer
 
         'FTP Download web.ini
         loesch = False
@@ -48,7 +48,7 @@ Partial Public Class Form_Wizard
         End If
         If updateLaden = True Then
             updateLaden = False
-            updateLaden = sFTPServer.sFTPdonwload(sFTPdir() & "web.ini", _
+            updateLaden = sFTPServer.sFTPdownload(sFTPdir() & "web.ini", _
                                         PfadTmp & "\web.ini", _
                                         Specialcolor, Nothing, Nothing, Nothing, "")
         End If
@@ -86,7 +86,7 @@ Partial Public Class Form_Wizard
         reqV_str = ""
         reqV = 0
         ReqLIC = ""
-        ReqStensl = False
+        ReqLG = False
         ReqGAEB = False
         istVDouble = 0.0
         ' Group headers use keys i*100 written as four digits, so group 3 reads section "0300".
@@ -133,9 +133,9 @@ Partial Public Class Form_Wizard
                             ' is not.
                             ReqLIC = ",,," & ReqLIC & ",,,"
                             If web.WertLesen(Format((l1 * 100) + l2, "0000").ToString, "LG", "", 1024).Trim.ToLower = "check" Then
-                                ReqStensl = True
+                                ReqLG = True
                             Else
-                                ReqStensl = False
+                                ReqLG = False
                             End If
                             If web.WertLesen(Format((l1 * 100) + l2, "0000").ToString, "GAEB", "", 1024).Trim.ToLower = "check" Then
                                 ReqGAEB = True
@@ -146,8 +146,8 @@ Partial Public Class Form_Wizard
                             istVDouble = NumericToDouble(istV)
                             ' Only packages whose zip size comes back above -1 get a row. The byte
                             ' count is kept for the size column.
-                            SpatialMax = sFTPServer.sFTPsize(sFTPdir() & "web" & Format((l1 * 100) + l2, "0000") & ".zip", "")
-                            If SpatialMax > -1 Then
+                            GroesseBytes = sFTPServer.sFTPsize(sFTPdir() & "web" & Format((l1 * 100) + l2, "0000") & ".zip", "")
+                            If GroesseBytes > -1 Then
                                 lvitem = New ListViewItem
                                 With lvitem
                                     .Name = "item" & Format((l1 * 100) + l2, "0000")
@@ -183,12 +183,12 @@ Partial Public Class Form_Wizard
                                     ' Bytes are converted to MB with a floor of 0.01, so 5,242,880
                                     ' bytes shows "5.00 MB" and a 2 KB file shows "0.01 MB" rather
                                     ' than 0.00. The Tag keeps raw bytes for SummeBerechnen.
-                                    Progress = CDbl(SpatialMax) / 1024.0 / 1024.0
-                                    If Progress < 0.01 Then
-                                        Progress = 0.01
+                                    GroesseMB = CDbl(GroesseBytes) / 1024.0 / 1024.0
+                                    If GroesseMB < 0.01 Then
+                                        GroesseMB = 0.01
                                     End If
-                                    lvsub.Text = Format(Progress, "#,##0.00") & " MB"
-                                    lvsub.Tag = SpatialMax
+                                    lvsub.Text = Format(GroesseMB, "#,##0.00") & " MB"
+                                    lvsub.Tag = GroesseBytes
                                     lvsub.ForeColor = Color.Silver
                                 End With
                                 .Items.Add(lvitem)
@@ -201,7 +201,7 @@ Partial Public Class Form_Wizard
                                 If InStr(ReqLIC, "," & LicInfo(0).Trim & ",", CompareMethod.Text) = 0 Then
                                     Icon.Image = My.Resources.Res_Icons.adm_of
                                     Icon.Tag = "lic_of"
-                                ElseIf ReqStensl = True AndAlso LG_PRG = "" Then
+                                ElseIf ReqLG = True AndAlso LG_PRG = "" Then
                                     Icon.Image = My.Resources.Res_Icons.pas_of
                                     Icon.Tag = "pas_of"
                                 ElseIf ReqGAEB = True AndAlso LG_GAEB = "" Then
@@ -365,7 +365,7 @@ Partial Public Class Form_Wizard
                             ' The flag is reset before every file, so only a cancel during this
                             ' file stops the loop.
                             But_Fokus.Tag = "go"
-                            updateLaden = sFTPServer.sFTPdonwload(sFTPdir() & .Items(i1).Tag.ToString, _
+                            updateLaden = sFTPServer.sFTPdownload(sFTPdir() & .Items(i1).Tag.ToString, _
                                                         PfadTmp & "\" & .Items(i1).Tag.ToString, _
                                                         Specialcolor, a4_PBrow, A4_PBgesamt, But_Fokus, logfile)
                             .RemoveEmbeddedControl(.GetEmbeddedControl(6, i1))

@@ -9,7 +9,7 @@ Imports syrora.BIMeasy.Wizard.BIMeasy.Extensions
 Partial Public Class Form_Wizard
    Inherits System.Windows.Forms.Form
 
-   Private Sub Form_Setup_Load(sender As System.Object, e As EventArgs) Handles MyBase.Load
+   Private Sub Form_Wizard_Load(sender As System.Object, e As EventArgs) Handles MyBase.Load
       ' Any statement that throws is skipped and layout carries on. A failing step leaves that
       ' control at its designer position without any message.
       On Error Resume Next
@@ -268,7 +268,7 @@ Partial Public Class Form_Wizard
       ' are rows 5 to 8. Inserting or reordering items means changing every one of these
       ' hard-coded indices.
       a3_LV.AddEmbeddedControl(A3_nullIcon, 1, 0)
-      AddHandler A3_nullIcon.MouseClick, AddressOf a3_FolderFolder_MouseClick
+      AddHandler A3_nullIcon.MouseClick, AddressOf a3_Folder_MouseClick
       ToolTip1.SetToolTip(A3_nullIcon, A3_Path.Tag.ToString)
       '-------------------------------------------------------------------------------------------------------------------------------------
 
@@ -283,7 +283,7 @@ Partial Public Class Form_Wizard
       a3_LV.Items.Add(A3_Item)
       A3_nullIcon = New PictureBox : A3_nullIcon.Tag = A3_Path.Tag : A3_nullIcon.Image = My.Resources.Res_Icons.dir1
       a3_LV.AddEmbeddedControl(A3_nullIcon, 1, 1)
-      AddHandler A3_nullIcon.MouseClick, AddressOf a3_FolderFolder_MouseClick
+      AddHandler A3_nullIcon.MouseClick, AddressOf a3_Folder_MouseClick
       ToolTip1.SetToolTip(A3_nullIcon, A3_Path.Tag.ToString)
       '-------------------------------------------------------------------------------------------------------------------------------------
 
@@ -298,7 +298,7 @@ Partial Public Class Form_Wizard
       a3_LV.Items.Add(A3_Item)
       A3_nullIcon = New PictureBox : A3_nullIcon.Tag = A3_Path.Tag : A3_nullIcon.Image = My.Resources.Res_Icons.dir1
       a3_LV.AddEmbeddedControl(A3_nullIcon, 1, 2)
-      AddHandler A3_nullIcon.MouseClick, AddressOf a3_FolderFolder_MouseClick
+      AddHandler A3_nullIcon.MouseClick, AddressOf a3_Folder_MouseClick
       ToolTip1.SetToolTip(A3_nullIcon, A3_Path.Tag.ToString)
       '-------------------------------------------------------------------------------------------------------------------------------------
 
@@ -343,7 +343,7 @@ Partial Public Class Form_Wizard
       If LG_PRG <> "" Then
          A3_nullIcon = New PictureBox : A3_nullIcon.Tag = A3_Path.Tag : A3_nullIcon.Image = My.Resources.Res_Icons.dir1
          a3_LV.AddEmbeddedControl(A3_nullIcon, 1, 5)
-         AddHandler A3_nullIcon.MouseClick, AddressOf a3_FolderFolder_MouseClick
+         AddHandler A3_nullIcon.MouseClick, AddressOf a3_Folder_MouseClick
          ToolTip1.SetToolTip(A3_nullIcon, A3_Path.Tag.ToString)
       End If
       '-------------------------------------------------------------------------------------------------------------------------------------
@@ -360,7 +360,7 @@ Partial Public Class Form_Wizard
       If LG_DATA <> "" Then
          A3_nullIcon = New PictureBox : A3_nullIcon.Tag = A3_Path.Tag : A3_nullIcon.Image = My.Resources.Res_Icons.dir1
          a3_LV.AddEmbeddedControl(A3_nullIcon, 1, 6)
-         AddHandler A3_nullIcon.MouseClick, AddressOf a3_FolderFolder_MouseClick
+         AddHandler A3_nullIcon.MouseClick, AddressOf a3_Folder_MouseClick
          ToolTip1.SetToolTip(A3_nullIcon, A3_Path.Tag.ToString)
       End If
       '-------------------------------------------------------------------------------------------------------------------------------------
@@ -377,7 +377,7 @@ Partial Public Class Form_Wizard
       If LG_AE <> "" Then
          A3_nullIcon = New PictureBox : A3_nullIcon.Tag = A3_Path.Tag : A3_nullIcon.Image = My.Resources.Res_Icons.dir1
          a3_LV.AddEmbeddedControl(A3_nullIcon, 1, 7)
-         AddHandler A3_nullIcon.MouseClick, AddressOf a3_FolderFolder_MouseClick
+         AddHandler A3_nullIcon.MouseClick, AddressOf a3_Folder_MouseClick
          ToolTip1.SetToolTip(A3_nullIcon, A3_Path.Tag.ToString)
       End If
       '-------------------------------------------------------------------------------------------------------------------------------------
@@ -394,7 +394,7 @@ Partial Public Class Form_Wizard
       If LG_GAEB <> "" Then
          A3_nullIcon = New PictureBox : A3_nullIcon.Tag = A3_Path.Tag : A3_nullIcon.Image = My.Resources.Res_Icons.dir1
          a3_LV.AddEmbeddedControl(A3_nullIcon, 1, 8)
-         AddHandler A3_nullIcon.MouseClick, AddressOf a3_FolderFolder_MouseClick
+         AddHandler A3_nullIcon.MouseClick, AddressOf a3_Folder_MouseClick
          ToolTip1.SetToolTip(A3_nullIcon, A3_Path.Tag.ToString)
       End If
       '-------------------------------------------------------------------------------------------------------------------------------------

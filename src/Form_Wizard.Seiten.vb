@@ -192,9 +192,8 @@ LBL_nextLine:
         End With
     End Sub
 
-    Private Sub a3_FolderFolder_MouseClick(sender As Object, e As MouseEventArgs)
+    Private Sub a3_Folder_MouseClick(sender As Object, e As MouseEventArgs)
         On Error Resume Next
-        Dim source As Control = CType(sender, Control)
         If (Directory.Exists(sender.tag.ToString)) Then
             Process.Start(sender.tag.ToString)
         End If
@@ -373,17 +372,17 @@ LBL_nextLine:
         If IsNothing(item) Then
             Exit Sub
         End If
-        Dim myFrortgang As PictureBox = a4_LV.GetEmbeddedControl(0, item.Index)
+        Dim myIcon As PictureBox = a4_LV.GetEmbeddedControl(0, item.Index)
         ' Rows tagged lic_of or pas_of cannot be toggled. All other rows switch between akt_on and
         ' akt_of, and the total is then recalculated.
-        If myFrortgang.Tag.ToString.ToLower = "lic_of".ToLower Then Exit Sub
-        If myFrortgang.Tag.ToString.ToLower = "pas_of".ToLower Then Exit Sub
-        If myFrortgang.Tag.ToString.ToLower = "akt_on".ToLower Then
-            myFrortgang.Image = My.Resources.Res_Icons.akt_of
-            myFrortgang.Tag = "akt_of"
+        If myIcon.Tag.ToString.ToLower = "lic_of".ToLower Then Exit Sub
+        If myIcon.Tag.ToString.ToLower = "pas_of".ToLower Then Exit Sub
+        If myIcon.Tag.ToString.ToLower = "akt_on".ToLower Then
+            myIcon.Image = My.Resources.Res_Icons.akt_of
+            myIcon.Tag = "akt_of"
         Else
-            myFrortgang.Image = My.Resources.Res_Icons.akt_on
-            myFrortgang.Tag = "akt_on"
+            myIcon.Image = My.Resources.Res_Icons.akt_on
+            myIcon.Tag = "akt_on"
         End If
         SummeBerechnen()
     End Sub

@@ -34,11 +34,11 @@ Partial Public Class Form_Wizard
     Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
         ' A failing draw call does not stop the rest. The frame lines are still drawn.
         On Error Resume Next
-        Dim canvas As Pen = New Pen(Specialcolor)
+        Dim Linie1 As Pen = New Pen(Specialcolor)
         Dim Linie2 As Pen = New Pen(Color.Black)
         ' This separator sits above the button row. With a client height of 400, a 23-pixel button
         ' and Rahmen 8, it is drawn at y = 400 - 23 - 16 = 361.
-        e.Graphics.DrawLine(canvas, 0, Me.ClientRectangle.Height - But_cancel.Height - 2 * Rahmen, Me.Width, Me.ClientRectangle.Height - But_cancel.Height - 2 * Rahmen) 'hier Farbe der Line ändern
+        e.Graphics.DrawLine(Linie1, 0, Me.ClientRectangle.Height - But_cancel.Height - 2 * Rahmen, Me.Width, Me.ClientRectangle.Height - But_cancel.Height - 2 * Rahmen) 'hier Farbe der Line ändern
         e.Graphics.DrawLine(Linie2, 0, 0, Me.Width, 0) 'oben waag-Rechte
         ' Pixel coordinates start at 0, so Height - 1 is the last visible row. A line at Height
         ' would fall outside the form.
@@ -46,7 +46,7 @@ Partial Public Class Form_Wizard
         e.Graphics.DrawLine(Linie2, 0, 0, 0, Me.Height) ' links senkrecht-rechts
         ' Width - 1 keeps the right edge inside the form, matching the bottom line.
         e.Graphics.DrawLine(Linie2, Me.Width - 1, 0, Me.Width - 1, Me.Height) 'rechts senkrecht-rechts
-        canvas.Dispose() : Linie2.Dispose()
+        Linie1.Dispose() : Linie2.Dispose()
     End Sub
 
 End Class

@@ -5,7 +5,7 @@ Public Class INIRegistry
     Public Enum ERegistryPossibleRoots
         HKEY_CURRENT_USER
         HKEY_LOCAL_MACHINE
-        XorX_LOCAL_MACHINE  ' LOCAL_MACHINE in der anderen Ansicht (32 <-> 64 Bit)
+        HKEY_LOCAL_MACHINE_WOW64  ' LOCAL_MACHINE in der anderen Ansicht (32 <-> 64 Bit)
     End Enum
 
     ' Wert als Text, fehlt Schlüssel oder Wert: Standard

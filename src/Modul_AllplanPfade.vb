@@ -58,30 +58,30 @@ Module Modul_AllplanPfade
                   & INI_Reg.QueryValue(INIRegistry.ERegistryPossibleRoots.HKEY_LOCAL_MACHINE, _
                     "Software\Nemetschek\Allplan\" & nRegVersion & ".0\InstallRoot", "ProgramDataPath", "")
             Else
-                ' The XorX_LOCAL_MACHINE root is read only when ProgramDrive under
+                ' The HKEY_LOCAL_MACHINE_WOW64 root is read only when ProgramDrive under
                 ' HKEY_LOCAL_MACHINE is empty. One root supplies all values, and they are never
                 ' mixed.
-                If INI_Reg.QueryValue(INIRegistry.ERegistryPossibleRoots.XorX_LOCAL_MACHINE, _
+                If INI_Reg.QueryValue(INIRegistry.ERegistryPossibleRoots.HKEY_LOCAL_MACHINE_WOW64, _
                     "Software\Nemetschek\Allplan\" & nRegVersion & ".0\InstallRoot", "ProgramDrive", "") <> "" Then
-                    sProgDrive = INI_Reg.QueryValue(INIRegistry.ERegistryPossibleRoots.XorX_LOCAL_MACHINE, _
+                    sProgDrive = INI_Reg.QueryValue(INIRegistry.ERegistryPossibleRoots.HKEY_LOCAL_MACHINE_WOW64, _
                         "SOFTWARE\Nemetschek\Allplan\" & nRegVersion & ".0\InstallRoot", "ProgramDrive", "")
-                    sPathP = INI_Reg.QueryValue(INIRegistry.ERegistryPossibleRoots.XorX_LOCAL_MACHINE, _
+                    sPathP = INI_Reg.QueryValue(INIRegistry.ERegistryPossibleRoots.HKEY_LOCAL_MACHINE_WOW64, _
                         "SOFTWARE\Nemetschek\Allplan\" & nRegVersion & ".0\InstallRoot", "ProgramPath", "")
-                    sPathPData = INI_Reg.QueryValue(INIRegistry.ERegistryPossibleRoots.XorX_LOCAL_MACHINE, _
+                    sPathPData = INI_Reg.QueryValue(INIRegistry.ERegistryPossibleRoots.HKEY_LOCAL_MACHINE_WOW64, _
                         "SOFTWARE\Nemetschek\Allplan\" & nRegVersion & ".0\InstallRoot", "ProgramDataDrive", "")
-                    sPathPDataPath = INI_Reg.QueryValue(INIRegistry.ERegistryPossibleRoots.XorX_LOCAL_MACHINE, _
+                    sPathPDataPath = INI_Reg.QueryValue(INIRegistry.ERegistryPossibleRoots.HKEY_LOCAL_MACHINE_WOW64, _
                         "SOFTWARE\Nemetschek\Allplan\" & nRegVersion & ".0\InstallRoot", "ProgramDataPath", "")
-                    sNetDrive = INI_Reg.QueryValue(INIRegistry.ERegistryPossibleRoots.XorX_LOCAL_MACHINE, _
+                    sNetDrive = INI_Reg.QueryValue(INIRegistry.ERegistryPossibleRoots.HKEY_LOCAL_MACHINE_WOW64, _
                         "SOFTWARE\Nemetschek\Allplan\" & nRegVersion & ".0\InstallRoot", "NetDrive", "")
-                    sNetPath = INI_Reg.QueryValue(INIRegistry.ERegistryPossibleRoots.XorX_LOCAL_MACHINE, _
+                    sNetPath = INI_Reg.QueryValue(INIRegistry.ERegistryPossibleRoots.HKEY_LOCAL_MACHINE_WOW64, _
                         "SOFTWARE\Nemetschek\Allplan\" & nRegVersion & ".0\InstallRoot", "NetPath", "")
-                    sDataDrive = INI_Reg.QueryValue(INIRegistry.ERegistryPossibleRoots.XorX_LOCAL_MACHINE, _
+                    sDataDrive = INI_Reg.QueryValue(INIRegistry.ERegistryPossibleRoots.HKEY_LOCAL_MACHINE_WOW64, _
                         "SOFTWARE\Nemetschek\Allplan\" & nRegVersion & ".0\InstallRoot", "DataDrive", "")
-                    sDataPath = INI_Reg.QueryValue(INIRegistry.ERegistryPossibleRoots.XorX_LOCAL_MACHINE, _
+                    sDataPath = INI_Reg.QueryValue(INIRegistry.ERegistryPossibleRoots.HKEY_LOCAL_MACHINE_WOW64, _
                         "SOFTWARE\Nemetschek\Allplan\" & nRegVersion & ".0\InstallRoot", "DataPath", "")
-                    sAllplan_PathProgramData = INI_Reg.QueryValue(INIRegistry.ERegistryPossibleRoots.XorX_LOCAL_MACHINE, _
+                    sAllplan_PathProgramData = INI_Reg.QueryValue(INIRegistry.ERegistryPossibleRoots.HKEY_LOCAL_MACHINE_WOW64, _
                         "Software\Nemetschek\Allplan\" & nRegVersion & ".0\InstallRoot", "ProgramDataDrive", "") _
-                        & INI_Reg.QueryValue(INIRegistry.ERegistryPossibleRoots.XorX_LOCAL_MACHINE, _
+                        & INI_Reg.QueryValue(INIRegistry.ERegistryPossibleRoots.HKEY_LOCAL_MACHINE_WOW64, _
                         "Software\Nemetschek\Allplan\" & nRegVersion & ".0\InstallRoot", "ProgramDataPath", "")
                 Else
                     ' Nothing is found under either root, so 0 is returned and no ByRef output is
@@ -237,7 +237,7 @@ Module Modul_AllplanPfade
                 Else
                     If INI_Reg.QueryValue(INIRegistry.ERegistryPossibleRoots.HKEY_LOCAL_MACHINE, _
                     "SOFTWARE\Nemetschek\Allplan\" & nRegVersion & ".0\InstallTrace", "NETMANAGER", "").ToLower <> "on" _
-                    AndAlso INI_Reg.QueryValue(INIRegistry.ERegistryPossibleRoots.XorX_LOCAL_MACHINE, _
+                    AndAlso INI_Reg.QueryValue(INIRegistry.ERegistryPossibleRoots.HKEY_LOCAL_MACHINE_WOW64, _
                     "SOFTWARE\Nemetschek\Allplan\" & nRegVersion & ".0\InstallTrace", "NETMANAGER", "").ToLower <> "on" Then
                         nAllpl_Workgroup = False
                     Else

@@ -326,17 +326,17 @@ Module Modul_Start
 
             If IO.File.Exists(nachFile) = False Then IO.File.Copy(vonFile, nachFile, True) : nNeu = True
 
-            Dim Versions_Von_Info = FileVersionInfo.GetVersionInfo(nachFile)
-            Dim Versions_Nach_Info = FileVersionInfo.GetVersionInfo(vonFile)
+            Dim Versions_Nach_Info = FileVersionInfo.GetVersionInfo(nachFile)
+            Dim Versions_Von_Info = FileVersionInfo.GetVersionInfo(vonFile)
 
-            ' Versions_Nach_Info holds the source file and Versions_Von_Info the target, so this
+            ' Versions_Von_Info holds the source file and Versions_Nach_Info the target, so this
             ' copies only when the source is strictly newer. After a first-time copy both describe
             ' the same content, and nothing is copied again.
-            If RegCOMServer.VersionsString2VersionsNummer(Versions_Nach_Info.FileVersion) > RegCOMServer.VersionsString2VersionsNummer(Versions_Von_Info.FileVersion) Then
+            If RegCOMServer.VersionsString2VersionsNummer(Versions_Von_Info.FileVersion) > RegCOMServer.VersionsString2VersionsNummer(Versions_Nach_Info.FileVersion) Then
                 IO.File.Copy(vonFile, nachFile, True)
             ElseIf LCase(Right(vonFile, Len("Uninstall " & ProgrammName & ".exe"))) = LCase("Uninstall " & ProgrammName & ".exe") Or
                    LCase(Right(vonFile, Len(ProduktKurz & ".ico"))) = LCase(ProduktKurz & ".ico") Then
-                If RegCOMServer.VersionsString2VersionsNummer(Versions_Nach_Info.FileVersion) >= RegCOMServer.VersionsString2VersionsNummer(Versions_Von_Info.FileVersion) Then
+                If RegCOMServer.VersionsString2VersionsNummer(Versions_Von_Info.FileVersion) >= RegCOMServer.VersionsString2VersionsNummer(Versions_Nach_Info.FileVersion) Then
                     IO.File.Copy(vonFile, nachFile, True)
                 End If
             End If
@@ -346,7 +346,7 @@ Module Modul_Start
             ' registration the result is just whether the target exists. Any exception yields
             ' False.
             If nRegistrieren = True Then
-                If nNeu = True Or RegCOMServer.VersionsString2VersionsNummer(Versions_Nach_Info.FileVersion) > RegCOMServer.VersionsString2VersionsNummer(Versions_Von_Info.FileVersion) Then
+                If nNeu = True Or RegCOMServer.VersionsString2VersionsNummer(Versions_Von_Info.FileVersion) > RegCOMServer.VersionsString2VersionsNummer(Versions_Nach_Info.FileVersion) Then
                     nVersion = True
                     If RegCOMServer.RegisterServer(nachFile, nVersion) = True Then
                         SonderCopy = True
@@ -419,7 +419,7 @@ Module Modul_Start
 
     Public Function runSetACLexe(ByVal nACLFile As String, ByVal nTyp As String,
                                  ByVal nPfad As String, ByVal nSID As String,
-                                 ByVal nPermisson As String, ByVal nLog As String, Optional ByRef nLogDelete As Boolean = True) As Boolean
+                                 ByVal nPermission As String, ByVal nLog As String, Optional ByRef nLogDelete As Boolean = True) As Boolean
         On Error GoTo L0
 
         nPfad = Trim(nPfad) : If Right(nPfad, 1) = "\" Then nPfad = Left(nPfad, Len(nPfad) - 1) '\ am Ende wegschneiden
@@ -437,7 +437,7 @@ Module Modul_Start
             ACLStartInfo.FileName = """" & nACLFile & """"
             ACLStartInfo.Arguments = "-on " & """" & Trim(ArgClean(nPfad)) & """" & " -ot " &
                                       Trim(LCase(ArgClean(nTyp))) & " -actn ace -ace " & """" & "n:" & Trim(ArgClean(nSID)) &
-                                      ";p:" & Trim(ArgClean(nPermisson)) & """" & " -log " & """" & ArgClean(nLog) & """" & " -silent"
+                                      ";p:" & Trim(ArgClean(nPermission)) & """" & " -log " & """" & ArgClean(nLog) & """" & " -silent"
             ACLStartInfo.WindowStyle = ProcessWindowStyle.Hidden
             Dim ACLprocess = Process.Start(ACLStartInfo)
             ACLprocess.WaitForExit()
@@ -463,7 +463,7 @@ Module Modul_Start
             Dim ACLStartInfo = New ProcessStartInfo()
             ACLStartInfo.FileName = """" & nACLFile & """"
             ACLStartInfo.Arguments = "-on " & """" & Trim(ArgClean(nPfad)) & """" & " -ot " & Trim(LCase(ArgClean(nTyp))) &
-                                      " -actn ace -ace " & """" & "n:" & Trim(ArgClean(nSID)) & ";p:" & Trim(ArgClean(nPermisson)) & """" & " -silent"
+                                      " -actn ace -ace " & """" & "n:" & Trim(ArgClean(nSID)) & ";p:" & Trim(ArgClean(nPermission)) & """" & " -silent"
             ACLStartInfo.WindowStyle = ProcessWindowStyle.Hidden
             Dim ACLprocess = Process.Start(ACLStartInfo)
             ACLprocess.WaitForExit()

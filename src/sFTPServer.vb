@@ -92,7 +92,7 @@ Module sFTPServer
         Return sFTPsize
     End Function
 
-    Public Function sFTPdonwload(ByVal RemoteFilePath As String, ByVal LocalFilePath As String, ByVal nProgressColor As System.Drawing.Color, ByVal nProgressDetail As ProgressBarEX, ByVal nProgressAll As ProgressBarEX, ByVal nCancelButton As TextBox, Optional nLogFile As String = "") As Boolean
+    Public Function sFTPdownload(ByVal RemoteFilePath As String, ByVal LocalFilePath As String, ByVal nProgressColor As System.Drawing.Color, ByVal nProgressDetail As ProgressBarEX, ByVal nProgressAll As ProgressBarEX, ByVal nCancelButton As TextBox, Optional nLogFile As String = "") As Boolean
         nSuccess = False
         Try
             CancelButton = nCancelButton

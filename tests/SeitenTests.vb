@@ -134,7 +134,7 @@ Public Class SeitenTests
                     Next
                     Assert.Equal(Not mitLG, f.a3_LGweb.Visible)
                     ' Klick auf ein Ordnersymbol übergibt den Ordner dem Öffner
-                    Aufrufen(f, "a3_FolderFolder_MouseClick", f.a3_LV.GetEmbeddedControl(1, 0), New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0))
+                    Aufrufen(f, "a3_Folder_MouseClick", f.a3_LV.GetEmbeddedControl(1, 0), New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0))
                     Assert.True(Geoeffnet(soll(0).Replace("\", "/")))
                 End Using
             Next

@@ -200,7 +200,7 @@ Public Class ServerTests
         Dim Ordner = TestOrdner("sftp")
         Assert.False(sFTPServer.sFTPconnect(sFTPhost, sFTPport, sFTPuser, "", 0, "", "", "", "", Ordner & "/FTPlog.txt"))
         Assert.True(sFTPServer.sFTPconnect(sFTPhost, sFTPport, sFTPuser, sFTPpwd, 0, "", "", "", ""))
-        Assert.True(sFTPServer.sFTPdonwload(sFTPfolder & "web0001.zip", Ordner & "/web0001.zip", Color.Red, New ProgressBarEX, Nothing, Nothing))
+        Assert.True(sFTPServer.sFTPdownload(sFTPfolder & "web0001.zip", Ordner & "/web0001.zip", Color.Red, New ProgressBarEX, Nothing, Nothing))
         Assert.Equal(File.ReadAllBytes(Path.Combine(Server, "web0001.zip")), File.ReadAllBytes(Ordner & "/web0001.zip"))
         sFTPServer.sFTPdisconnect()
     End Sub
