@@ -241,10 +241,10 @@ Partial Public Class Form_Wizard
         ' Writes back whatever the proxy dialog left in the Wizard fields. The port is already
         ' held as text.
         iniWindows.WertSchreiben("Settings", "ProxyType", Wizard.ProxyType.ToString())
-        iniWindows.WertSchreiben("Settings", "ProxyHost", Wizard.ProxyHost.ToString())
-        iniWindows.WertSchreiben("Settings", "ProxyPort", Wizard.ProxyPort.ToString())
-        iniWindows.WertSchreiben("Settings", "ProxyUser", Wizard.ProxyUser.ToString())
-        iniWindows.WertSchreiben("Settings", "ProxyPassword", Wizard.ProxyPassword.ToString())
+        iniWindows.WertSchreiben("Settings", "ProxyHost", Wizard.ProxyHost)
+        iniWindows.WertSchreiben("Settings", "ProxyPort", Wizard.ProxyPort)
+        iniWindows.WertSchreiben("Settings", "ProxyUser", Wizard.ProxyUser)
+        iniWindows.WertSchreiben("Settings", "ProxyPassword", Wizard.ProxyPassword)
     End Sub
 
     Private Sub But_back_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles But_back.Click

@@ -10,18 +10,14 @@ Partial Public Class Form_Wizard
     ''' </summary>
     Private Function PaketeEinlesen() As Integer
         On Error Resume Next
-        Dim loesch As Boolean = False
         Dim updateLaden As Boolean = False
         PaketeEinlesen = -1
         Dim i As Integer
         Dim Icon As PictureBox
         Dim web As INIunicode
-        Dim webtmp As INIunicode
         Dim ProgList As INIunicode
-        Dim PName As String = ""
         Dim sName As String = ""
         Dim istV As String = ""
-        Dim Ident As Integer = 0
         Dim reqV As Double = 0
         Dim reqV_str As String = ""
         Dim ReqLIC As String = ""
@@ -37,7 +33,6 @@ Partial Public Class Form_Wizard
         Dim GroesseBytes As Integer
 
         'FTP Download web.ini
-        loesch = False
         ' Each step (unlock, connect, download) runs only if the previous one returned True.
         updateLaden = sFTPServer.sFTPunlock("")
         If updateLaden = True Then
@@ -55,34 +50,27 @@ Partial Public Class Form_Wizard
         ' Success is judged by whether web.ini exists in PfadTmp, not by the return value of the
         ' download.
         If System.IO.File.Exists(PfadTmp & "\web.ini") = False Then
-            loesch = sFTPServer.sFTPdisconnect("")
+            sFTPServer.sFTPdisconnect("")
             MsgBox("Paketdefinition konnte nicht vom Server kopiert werden!", MsgBoxStyle.Information, _
                     ProgrammName)
             PaketeEinlesen = -1
             Exit Function
         End If
-        Dim verzDateiname As String
-        Dim i2 As String
         Dim Min As Double = NumericToDouble(INIunicodeDirect.DirectRead(PfadTmp & "\web.ini", "Setup", "Min", "", 1024))
         ' Min is the lowest setup version the package list accepts, compared with the numeric
         ' version in Adr21.Tag.
         If Min > CDbl(Adr21.Tag) Then
-            loesch = sFTPServer.sFTPdisconnect("")
+            sFTPServer.sFTPdisconnect("")
             MsgBox("Pakete sind für dieses Setup nicht zulässig!" & vbCrLf & "Bitte verwenden Sie ein Setup mit der Versionsnummer >= " _
                                     & ToPointVersion(Min), MsgBoxStyle.Information, ProgrammName)
             PaketeEinlesen = -1
             Exit Function
         End If
         web = New INIunicode(PfadTmp & "\web.ini")
-        webtmp = New INIunicode(PfadTmp & "\xxx.ini")
         ProgList = New INIunicode(String.Empty)
 
-        PName = ""
-        verzDateiname = ""
         istV = ""
         sName = ""
-        Ident = 0
-        i2 = ""
         reqV_str = ""
         reqV = 0
         ReqLIC = ""
@@ -92,7 +80,7 @@ Partial Public Class Form_Wizard
         ' Group headers use keys i*100 written as four digits, so group 3 reads section "0300".
         ' There are up to 30 groups.
         For i = 0 To 29
-            sName = web.WertLesen(Format(i * 100, "0000").ToString, "Name", "", 1024).Trim
+            sName = web.WertLesen(Format(i * 100, "0000"), "Name", "", 1024).Trim
             If sName <> "" Then
                 p(i) = sName
             Else
@@ -123,26 +111,26 @@ Partial Public Class Form_Wizard
                     ' Packages in a group use keys group*100+n with n from 1 to 99, so group 3,
                     ' package 7 is section "0307" and file web0307.zip.
                     For l2 As Integer = 1 To 99
-                        sName = web.WertLesen(Format((l1 * 100) + l2, "0000").ToString, "Name", "", 1024).Trim
+                        sName = web.WertLesen(Format((l1 * 100) + l2, "0000"), "Name", "", 1024).Trim
                         If sName <> "" Then
-                            reqV_str = web.WertLesen(Format((l1 * 100) + l2, "0000").ToString, "Version", "", 1024).Trim
+                            reqV_str = web.WertLesen(Format((l1 * 100) + l2, "0000"), "Version", "", 1024).Trim
                             reqV = NumericToDouble(reqV_str)
-                            ReqLIC = web.WertLesen(Format((l1 * 100) + l2, "0000").ToString, "License", "", 1024).Trim
+                            ReqLIC = web.WertLesen(Format((l1 * 100) + l2, "0000"), "License", "", 1024).Trim
                             ' The comma padding lets the InStr below match only a whole entry.
                             ' License "A,B" becomes ",,,A,B,,," and ",A," is found, while ",AB,"
                             ' is not.
                             ReqLIC = ",,," & ReqLIC & ",,,"
-                            If web.WertLesen(Format((l1 * 100) + l2, "0000").ToString, "LG", "", 1024).Trim.ToLower = "check" Then
+                            If web.WertLesen(Format((l1 * 100) + l2, "0000"), "LG", "", 1024).Trim.ToLower = "check" Then
                                 ReqLG = True
                             Else
                                 ReqLG = False
                             End If
-                            If web.WertLesen(Format((l1 * 100) + l2, "0000").ToString, "GAEB", "", 1024).Trim.ToLower = "check" Then
+                            If web.WertLesen(Format((l1 * 100) + l2, "0000"), "GAEB", "", 1024).Trim.ToLower = "check" Then
                                 ReqGAEB = True
                             Else
                                 ReqGAEB = False
                             End If
-                            istV = ProgList.WertLesen(Format((l1 * 100) + l2, "0000").ToString, "Version", "", 1024).Trim
+                            istV = ProgList.WertLesen(Format((l1 * 100) + l2, "0000"), "Version", "", 1024).Trim
                             istVDouble = NumericToDouble(istV)
                             ' Only packages whose zip size comes back above -1 get a row. The byte
                             ' count is kept for the size column.
@@ -183,7 +171,7 @@ Partial Public Class Form_Wizard
                                     ' Bytes are converted to MB with a floor of 0.01, so 5,242,880
                                     ' bytes shows "5.00 MB" and a 2 KB file shows "0.01 MB" rather
                                     ' than 0.00. The Tag keeps raw bytes for SummeBerechnen.
-                                    GroesseMB = CDbl(GroesseBytes) / 1024.0 / 1024.0
+                                    GroesseMB = GroesseBytes / 1024.0 / 1024.0
                                     If GroesseMB < 0.01 Then
                                         GroesseMB = 0.01
                                     End If
@@ -226,7 +214,7 @@ Partial Public Class Form_Wizard
             .ResumeLayout()
         End With
         'FTP Disconnect 
-        loesch = sFTPServer.sFTPdisconnect("")
+        sFTPServer.sFTPdisconnect("")
     End Function
     ''' <summary>
     ''' Sums the bytes of selected packages not yet in PfadTmp. It colours the size column: green
@@ -267,7 +255,7 @@ Partial Public Class Form_Wizard
             a4_Download.Text = "Download starten ..."
             a4_Download.Visible = True
             a4_Summe.Visible = True
-            Dim pg As Double = CDbl(Summe) / 1024.0 / 1024.0
+            Dim pg As Double = Summe / 1024.0 / 1024.0
             If pg < 0.01 Then
                 pg = 0.01
             End If
@@ -311,7 +299,6 @@ Partial Public Class Form_Wizard
     ''' </summary>
     Private Sub a4_Download_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles a4_Download.Click
         On Error Resume Next
-        Dim loesch As Boolean = False
         Dim updateLaden As Boolean = False
         Dim logfile As String = PfadTmp & "\FTPlog.txt"
         But_Fokus.Focus()
@@ -390,7 +377,7 @@ Partial Public Class Form_Wizard
                 End With
             End If
             'FTP Disconnect 
-            loesch = sFTPServer.sFTPdisconnect(logfile)
+            sFTPServer.sFTPdisconnect(logfile)
         Else
             ' The running download ends, tidies up and unlocks the form itself.
             But_Fokus.Tag = "cancel"

@@ -127,13 +127,13 @@ Partial Public Class Form_Wizard
                         Else
                             'Del.txt liegt vor
                             Dim FO As New FileOperationAPIWrapper
-                            Dim File_Content As String = System.IO.File.ReadAllText(PfadTmp & "\Del.txt", System.Text.Encoding.Default).ToString
+                            Dim File_Content As String = System.IO.File.ReadAllText(PfadTmp & "\Del.txt", System.Text.Encoding.Default)
 
                             Dim String_Content() As String
                             String_Content = Split(File_Content, vbCrLf, -1, CompareMethod.Text)
 
                             For i = 0 To UBound(String_Content)
-                                Dim Content As String = ReplaceStrings(String_Content(i).ToString.Trim, True, True)
+                                Dim Content As String = ReplaceStrings(String_Content(i).Trim, True, True)
                                 ' Only a path inside the folder of its own leading placeholder counts, as for the extracted files.
                                 Dim Ordner As String = Split(String_Content(i).Trim, "\")(0), Basis As String = ReplaceStrings(Ordner, True, True)
                                 If Trim(Content) <> "" AndAlso Basis <> Ordner AndAlso IsInsideFolder(Content, Basis) Then
@@ -278,13 +278,13 @@ Partial Public Class Form_Wizard
                         Else
 
                             'Hide.txt liegt vor
-                            Dim File_Content As String = System.IO.File.ReadAllText(PfadTmp & "\Hide.txt", System.Text.Encoding.Default).ToString
+                            Dim File_Content As String = System.IO.File.ReadAllText(PfadTmp & "\Hide.txt", System.Text.Encoding.Default)
 
                             Dim String_Content() As String
                             String_Content = Split(File_Content, vbCrLf, -1, CompareMethod.Text)
 
                             For i = 0 To UBound(String_Content)
-                                Dim Content As String = ReplaceStrings(String_Content(i).ToString.Trim, True, True)
+                                Dim Content As String = ReplaceStrings(String_Content(i).Trim, True, True)
                                 ' Only a path inside the folder of its own leading placeholder counts, as for the extracted files.
                                 Dim Ordner As String = Split(String_Content(i).Trim, "\")(0), Basis As String = ReplaceStrings(Ordner, True, True)
                                 If Trim(Content) <> "" AndAlso Basis <> Ordner AndAlso IsInsideFolder(Content, Basis) Then

@@ -30,7 +30,7 @@ Partial Public Class Form_Wizard
                     startInfo.WindowStyle = ProcessWindowStyle.Hidden
                     Dim proc As Process = Process.Start(startInfo)
                     proc.WaitForExit()
-                    Dim PathTextArray() As String = Split(File.ReadAllText(PfadTmp & "\Prj.txt", System.Text.Encoding.Default).ToString, vbCrLf, , CompareMethod.Text)
+                    Dim PathTextArray() As String = Split(File.ReadAllText(PfadTmp & "\Prj.txt", System.Text.Encoding.Default), vbCrLf, , CompareMethod.Text)
                     ' An empty first line from -getpath means the project is unknown, so it is
                     ' created; otherwise it is left as it is.
                     If PathTextArray(0).Trim = "" Then

@@ -180,11 +180,11 @@ Module Modul_AllplanPfade
                         Dim objShare As Object
                         colShares = objWMIService.ExecQuery("Select * from Win32_Share")
                         For Each objShare In colShares
-                            If objShare.Name.ToString.Trim.ToLower = mText(1).ToString.Trim.ToLower Then
+                            If objShare.Name.ToString.Trim.ToLower = mText(1).Trim.ToLower Then
                                 nAllpl_PathNet = objShare.Path.ToString
                                 Dim i As Integer
                                 For i = 2 To UBound(mText)
-                                    nAllpl_PathNet = nAllpl_PathNet & "\" & mText(i).ToString.Trim
+                                    nAllpl_PathNet = nAllpl_PathNet & "\" & mText(i).Trim
                                 Next
                                 ' This is set only on a share match. A WMI failure is swallowed,
                                 ' and the net path from the registry or XML stays.

@@ -496,11 +496,11 @@ L0:
         ' Placeholders are matched case-insensitively.
         If nProduct = True Then
             ReplaceStrings = Replace(ReplaceStrings, "%ProgrammVersion%", ProgrammVersion.ToString, 1, -1, CompareMethod.Text)
-            ReplaceStrings = Replace(ReplaceStrings, "%HerstellerName%", HerstellerName.ToString, 1, -1, CompareMethod.Text)
-            ReplaceStrings = Replace(ReplaceStrings, "%ProduktName%", ProduktName.ToString, 1, -1, CompareMethod.Text)
-            ReplaceStrings = Replace(ReplaceStrings, "%ProduktKurz%", ProduktKurz.ToString, 1, -1, CompareMethod.Text)
-            ReplaceStrings = Replace(ReplaceStrings, "%ProgrammName%", ProgrammName.ToString, 1, -1, CompareMethod.Text)
-            ReplaceStrings = Replace(ReplaceStrings, "%ProgrammKurz%", ProgrammKurz.ToString, 1, -1, CompareMethod.Text)
+            ReplaceStrings = Replace(ReplaceStrings, "%HerstellerName%", HerstellerName, 1, -1, CompareMethod.Text)
+            ReplaceStrings = Replace(ReplaceStrings, "%ProduktName%", ProduktName, 1, -1, CompareMethod.Text)
+            ReplaceStrings = Replace(ReplaceStrings, "%ProduktKurz%", ProduktKurz, 1, -1, CompareMethod.Text)
+            ReplaceStrings = Replace(ReplaceStrings, "%ProgrammName%", ProgrammName, 1, -1, CompareMethod.Text)
+            ReplaceStrings = Replace(ReplaceStrings, "%ProgrammKurz%", ProgrammKurz, 1, -1, CompareMethod.Text)
         End If
 
         If nPath = True Then
