@@ -1,6 +1,6 @@
 Imports ICSharpCode.SharpZipLib.Zip
 
-' J7, J9-J11 mit dem laufenden SFTP-Stand-in und dem CAD-Stand-in
+' Lizenzliste, Pakete, Download und Kopieren mit dem laufenden SFTP-Stand-in und dem CAD-Stand-in
 Public Class ServerTests
     Implements IDisposable
 
@@ -51,7 +51,7 @@ Public Class ServerTests
     End Sub
 
     <Fact>
-    Public Sub J7_LicCheck_verweigert_gesperrt_und_freigeschaltet()
+    Public Sub LicCheck_verweigert_gesperrt_und_freigeschaltet()
         f = WizardStarten("j7")
         For Each frei In {False, True}
             Chilkat.SFtp.Freigeschaltet = frei
@@ -63,7 +63,7 @@ Public Class ServerTests
     End Sub
 
     <Fact>
-    Public Sub J9_Pakete_Liste_Symbole_Summe_Umschalten()
+    Public Sub Pakete_Liste_Symbole_Summe_Umschalten()
         Freigegeben("j9")
         Dim lv = f.a4_LV
         Assert.True(lv.Visible)
@@ -90,7 +90,7 @@ Public Class ServerTests
     End Sub
 
     <Fact>
-    Public Sub J9_Pakete_ohne_LG_GAEB_und_zu_altes_Setup()
+    Public Sub Pakete_ohne_LG_GAEB_und_zu_altes_Setup()
         Freigegeben("j9b")
         LG_PRG = "" : LG_GAEB = ""
         Aufrufen(f, "Pakete")
@@ -104,7 +104,7 @@ Public Class ServerTests
     End Sub
 
     <Fact>
-    Public Sub J10_Download_Abbruch_und_vollstaendig()
+    Public Sub Download_Abbruch_und_vollstaendig()
         Freigegeben("j10")
         Aufrufen(Symbol(1), "OnMouseClick", New MouseEventArgs(MouseButtons.Left, 1, 2, 2, 0))
         Dim Summe = CLng(f.a4_Summe.Tag)
@@ -140,7 +140,7 @@ Public Class ServerTests
     End Sub
 
     <Fact>
-    Public Sub J11_Kopieren_eigenes_Archiv_und_defektes()
+    Public Sub Kopieren_eigenes_Archiv_und_defektes()
         Freigegeben("j11")
         Dim Std = Cad & "/Netz/Std", Etc = Cad & "/ProgramData/Etc", Prj = Cad & "/Netz/Prj/T3Projekt.prj"
         Dim Ini = Etc & "/" & ProduktName & "." & ProgrammVersion, Deu = Std & "/ps000000.deu"

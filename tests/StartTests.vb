@@ -1,6 +1,6 @@
 Imports System.Diagnostics
 
-' Start des gebauten Programms (J1), Allplan-Pfade (J2), Prüfungen beim Anzeigen (J3), Settings.txt (J13), Links und Hilfe (J14), Kopf ziehen (J15)
+' Start des gebauten Programms, Allplan-Pfade, Prüfungen beim Anzeigen, Settings.txt, Links und Hilfe, Kopf ziehen
 Public Class StartTests
     Private Shared ReadOnly Exe As String = Path.Combine(Path.GetDirectoryName(GetType(StartTests).Assembly.Location),
                                                          "..", "..", "..", "..", "src", "bin", "Release", "net48", "syroraBIMeasyWizard.exe")
@@ -20,7 +20,7 @@ Public Class StartTests
         Return String.CompareOrdinal(iniWin.WertLesen("Settings", "SetupDate", "", 1024), Beginn) >= 0
     End Function
 
-    <Fact> Sub J1_Start_packtAus_und_zeigtWizard()
+    <Fact> Sub Start_packtAus_und_zeigtWizard()
         Dim Tmp = TestOrdner("j1"), Beginn = Now.ToString("yyyy-MM-dd - HH:mm:ss")
         ' Eine alte Sperrdatei löscht erst Form_Wizard_Shown: Zeichen, dass der Wizard angezeigt wird
         Dim Lck = CAD & "/Netz/Prj/n7771.lck"
@@ -39,7 +39,7 @@ Public Class StartTests
         End Using
     End Sub
 
-    <Fact> Sub J1_Start_ohneRegistrywerte_keinWizard()
+    <Fact> Sub Start_ohneRegistrywerte_keinWizard()
         Dim Tmp = TestOrdner("j1leer"), Beginn = Now.ToString("yyyy-MM-dd - HH:mm:ss")
         Using p = Starten(Tmp, TestOrdner("j1registry"))
             Try
@@ -52,7 +52,7 @@ Public Class StartTests
         End Using
     End Sub
 
-    <Fact> Sub J2_GetAllplanPath_Registry_und_NetManager()
+    <Fact> Sub GetAllplanPath_Registry_und_NetManager()
         Const Schl = "SOFTWARE\Nemetschek\Allplan\2098.0"
         Dim R = TestOrdner("j2"), Reg As New INIRegistry
         For Each n In {"Program", "ProgramData", "Net", "Data"}
@@ -78,7 +78,7 @@ Public Class StartTests
         End Try
     End Sub
 
-    <Fact> Sub J3_Shown_liestLizenz_und_Proxy()
+    <Fact> Sub Shown_liestLizenz_und_Proxy()
         Dim f = WizardStarten("j3")
         Try
             For Each w In {"LicenseID=4711", "LicenseCode=ABCD", "ProxyType=1", "ProxyHost=proxy.example", "ProxyPort=0080", "ProxyUser=benutzer", "ProxyPassword=geheim"}
@@ -95,7 +95,7 @@ Public Class StartTests
         End Try
     End Sub
 
-    <Fact> Sub J13_Adr1_schreibtSettings()
+    <Fact> Sub Adr1_schreibtSettings()
         Dim f = WizardStarten("SETUP_j13")
         Try
             Aufrufen(f, "Adr1_Click", f.Adr1, EventArgs.Empty)
@@ -108,7 +108,7 @@ Public Class StartTests
         End Try
     End Sub
 
-    <Fact> Sub J14_Links_und_Hilfe_erreichenOeffner()
+    <Fact> Sub Links_und_Hilfe_erreichenOeffner()
         Dim f = WizardStarten("SETUP_j14")
         Try
             File.WriteAllBytes(PfadTmp & "\Help.pdf", CType(Global.syrora.BIMeasy.Wizard.My.Resources.Res_Wizard.ResourceManager.GetObject("Help_pdf"), Byte()))
@@ -123,7 +123,7 @@ Public Class StartTests
         End Try
     End Sub
 
-    <Fact> Sub J15_KopfZiehen_verschiebtFenster()
+    <Fact> Sub KopfZiehen_verschiebtFenster()
         Dim f = WizardStarten("j15")
         Try
             Dim p0 = f.Location
