@@ -248,7 +248,7 @@ Partial Public Class Form_Wizard
 
       Dim A3_Item As ListViewItem
       Dim A3_SubItem As ListViewItem.ListViewSubItem
-      Dim A3_nullIcon As PictureBox
+      Dim A3_FolderIcon As PictureBox
       Dim A3_Path As ListViewItem.ListViewSubItem
       A3_Item = New ListViewItem()
       With A3_Item
@@ -262,14 +262,14 @@ Partial Public Class Form_Wizard
          A3_Path = .SubItems.Add(.Name & "_Path") : A3_Path.Tag = Allpl_PathProgram & "\PRG" : A3_Path.Text = PathShorten(Allpl_PathProgram & "\PRG", a3_LV.Columns(2).Width, .SubItems(2).Font, LabelSize, 20)
       End With
       a3_LV.Items.Add(A3_Item)
-      A3_nullIcon = New PictureBox : A3_nullIcon.Tag = A3_Path.Tag : A3_nullIcon.Image = My.Resources.Res_Icons.dir1
+      A3_FolderIcon = New PictureBox : A3_FolderIcon.Tag = A3_Path.Tag : A3_FolderIcon.Image = My.Resources.Res_Icons.dir1
       ' The row index passed to AddEmbeddedControl must match this item's position in a3_LV.Items.
       ' z01 to z03 are rows 0 to 2, z04 and z05 are rows 3 and 4 and have no icon, and z06 to z09
       ' are rows 5 to 8. Inserting or reordering items means changing every one of these
       ' hard-coded indices.
-      a3_LV.AddEmbeddedControl(A3_nullIcon, 1, 0)
-      AddHandler A3_nullIcon.MouseClick, AddressOf a3_Folder_MouseClick
-      ToolTip1.SetToolTip(A3_nullIcon, A3_Path.Tag.ToString)
+      a3_LV.AddEmbeddedControl(A3_FolderIcon, 1, 0)
+      AddHandler A3_FolderIcon.MouseClick, AddressOf a3_Folder_MouseClick
+      ToolTip1.SetToolTip(A3_FolderIcon, A3_Path.Tag.ToString)
       '-------------------------------------------------------------------------------------------------------------------------------------
 
       A3_Item = New ListViewItem()
@@ -281,10 +281,10 @@ Partial Public Class Form_Wizard
          A3_Path = .SubItems.Add(.Name & "_Path") : A3_Path.Tag = Allpl_PathProgramData : A3_Path.Text = PathShorten(Allpl_PathProgramData, a3_LV.Columns(2).Width, A3_Path.Font, LabelSize, 20)
       End With
       a3_LV.Items.Add(A3_Item)
-      A3_nullIcon = New PictureBox : A3_nullIcon.Tag = A3_Path.Tag : A3_nullIcon.Image = My.Resources.Res_Icons.dir1
-      a3_LV.AddEmbeddedControl(A3_nullIcon, 1, 1)
-      AddHandler A3_nullIcon.MouseClick, AddressOf a3_Folder_MouseClick
-      ToolTip1.SetToolTip(A3_nullIcon, A3_Path.Tag.ToString)
+      A3_FolderIcon = New PictureBox : A3_FolderIcon.Tag = A3_Path.Tag : A3_FolderIcon.Image = My.Resources.Res_Icons.dir1
+      a3_LV.AddEmbeddedControl(A3_FolderIcon, 1, 1)
+      AddHandler A3_FolderIcon.MouseClick, AddressOf a3_Folder_MouseClick
+      ToolTip1.SetToolTip(A3_FolderIcon, A3_Path.Tag.ToString)
       '-------------------------------------------------------------------------------------------------------------------------------------
 
       A3_Item = New ListViewItem()
@@ -296,10 +296,10 @@ Partial Public Class Form_Wizard
          A3_Path = .SubItems.Add(.Name & "_Path") : A3_Path.Tag = Allpl_PathNet : A3_Path.Text = PathShorten(Allpl_PathNet, a3_LV.Columns(2).Width, A3_Path.Font, LabelSize, 20)
       End With
       a3_LV.Items.Add(A3_Item)
-      A3_nullIcon = New PictureBox : A3_nullIcon.Tag = A3_Path.Tag : A3_nullIcon.Image = My.Resources.Res_Icons.dir1
-      a3_LV.AddEmbeddedControl(A3_nullIcon, 1, 2)
-      AddHandler A3_nullIcon.MouseClick, AddressOf a3_Folder_MouseClick
-      ToolTip1.SetToolTip(A3_nullIcon, A3_Path.Tag.ToString)
+      A3_FolderIcon = New PictureBox : A3_FolderIcon.Tag = A3_Path.Tag : A3_FolderIcon.Image = My.Resources.Res_Icons.dir1
+      a3_LV.AddEmbeddedControl(A3_FolderIcon, 1, 2)
+      AddHandler A3_FolderIcon.MouseClick, AddressOf a3_Folder_MouseClick
+      ToolTip1.SetToolTip(A3_FolderIcon, A3_Path.Tag.ToString)
       '-------------------------------------------------------------------------------------------------------------------------------------
 
       A3_Item = New ListViewItem()
@@ -341,10 +341,10 @@ Partial Public Class Form_Wizard
       ' Icon, click handler and tooltip are only added when the path is known. An empty path
       ' leaves a bare row.
       If LG_PRG <> "" Then
-         A3_nullIcon = New PictureBox : A3_nullIcon.Tag = A3_Path.Tag : A3_nullIcon.Image = My.Resources.Res_Icons.dir1
-         a3_LV.AddEmbeddedControl(A3_nullIcon, 1, 5)
-         AddHandler A3_nullIcon.MouseClick, AddressOf a3_Folder_MouseClick
-         ToolTip1.SetToolTip(A3_nullIcon, A3_Path.Tag.ToString)
+         A3_FolderIcon = New PictureBox : A3_FolderIcon.Tag = A3_Path.Tag : A3_FolderIcon.Image = My.Resources.Res_Icons.dir1
+         a3_LV.AddEmbeddedControl(A3_FolderIcon, 1, 5)
+         AddHandler A3_FolderIcon.MouseClick, AddressOf a3_Folder_MouseClick
+         ToolTip1.SetToolTip(A3_FolderIcon, A3_Path.Tag.ToString)
       End If
       '-------------------------------------------------------------------------------------------------------------------------------------
 
@@ -358,10 +358,10 @@ Partial Public Class Form_Wizard
       End With
       a3_LV.Items.Add(A3_Item)
       If LG_DATA <> "" Then
-         A3_nullIcon = New PictureBox : A3_nullIcon.Tag = A3_Path.Tag : A3_nullIcon.Image = My.Resources.Res_Icons.dir1
-         a3_LV.AddEmbeddedControl(A3_nullIcon, 1, 6)
-         AddHandler A3_nullIcon.MouseClick, AddressOf a3_Folder_MouseClick
-         ToolTip1.SetToolTip(A3_nullIcon, A3_Path.Tag.ToString)
+         A3_FolderIcon = New PictureBox : A3_FolderIcon.Tag = A3_Path.Tag : A3_FolderIcon.Image = My.Resources.Res_Icons.dir1
+         a3_LV.AddEmbeddedControl(A3_FolderIcon, 1, 6)
+         AddHandler A3_FolderIcon.MouseClick, AddressOf a3_Folder_MouseClick
+         ToolTip1.SetToolTip(A3_FolderIcon, A3_Path.Tag.ToString)
       End If
       '-------------------------------------------------------------------------------------------------------------------------------------
 
@@ -375,10 +375,10 @@ Partial Public Class Form_Wizard
       End With
       a3_LV.Items.Add(A3_Item)
       If LG_AE <> "" Then
-         A3_nullIcon = New PictureBox : A3_nullIcon.Tag = A3_Path.Tag : A3_nullIcon.Image = My.Resources.Res_Icons.dir1
-         a3_LV.AddEmbeddedControl(A3_nullIcon, 1, 7)
-         AddHandler A3_nullIcon.MouseClick, AddressOf a3_Folder_MouseClick
-         ToolTip1.SetToolTip(A3_nullIcon, A3_Path.Tag.ToString)
+         A3_FolderIcon = New PictureBox : A3_FolderIcon.Tag = A3_Path.Tag : A3_FolderIcon.Image = My.Resources.Res_Icons.dir1
+         a3_LV.AddEmbeddedControl(A3_FolderIcon, 1, 7)
+         AddHandler A3_FolderIcon.MouseClick, AddressOf a3_Folder_MouseClick
+         ToolTip1.SetToolTip(A3_FolderIcon, A3_Path.Tag.ToString)
       End If
       '-------------------------------------------------------------------------------------------------------------------------------------
 
@@ -392,10 +392,10 @@ Partial Public Class Form_Wizard
       End With
       a3_LV.Items.Add(A3_Item)
       If LG_GAEB <> "" Then
-         A3_nullIcon = New PictureBox : A3_nullIcon.Tag = A3_Path.Tag : A3_nullIcon.Image = My.Resources.Res_Icons.dir1
-         a3_LV.AddEmbeddedControl(A3_nullIcon, 1, 8)
-         AddHandler A3_nullIcon.MouseClick, AddressOf a3_Folder_MouseClick
-         ToolTip1.SetToolTip(A3_nullIcon, A3_Path.Tag.ToString)
+         A3_FolderIcon = New PictureBox : A3_FolderIcon.Tag = A3_Path.Tag : A3_FolderIcon.Image = My.Resources.Res_Icons.dir1
+         a3_LV.AddEmbeddedControl(A3_FolderIcon, 1, 8)
+         AddHandler A3_FolderIcon.MouseClick, AddressOf a3_Folder_MouseClick
+         ToolTip1.SetToolTip(A3_FolderIcon, A3_Path.Tag.ToString)
       End If
       '-------------------------------------------------------------------------------------------------------------------------------------
       If LG_PRG = "" Then
