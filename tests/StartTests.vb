@@ -12,6 +12,7 @@ Public Class StartTests
         Dim si As New ProcessStartInfo("mono", """" & Exe & """") With {.UseShellExecute = False}
         si.EnvironmentVariables("TMPDIR") = Tmp
         If RegPfad IsNot Nothing Then si.EnvironmentVariables("MONO_REGISTRY_PATH") = RegPfad
+        iniWin.WertSchreiben("Settings", "SetupDate", "") ' der Wert eines vorigen Starts derselben Sekunde zählt nicht
         Return Process.Start(si)
     End Function
 
