@@ -37,7 +37,7 @@ Partial Public Class Form_Wizard
         Dim Linie1 As Pen = New Pen(Specialcolor)
         Dim Linie2 As Pen = New Pen(Color.Black)
         ' This separator sits above the button row. With a client height of 400, a 23-pixel button
-        ' and Rahmen 8, it is drawn at y = 400 - 23 - 16 = 361.
+        ' and Rahmen 10, it is drawn at y = 400 - 23 - 20 = 357.
         e.Graphics.DrawLine(Linie1, 0, Me.ClientRectangle.Height - But_cancel.Height - 2 * Rahmen, Me.Width, Me.ClientRectangle.Height - But_cancel.Height - 2 * Rahmen) 'hier Farbe der Line ändern
         e.Graphics.DrawLine(Linie2, 0, 0, Me.Width, 0) 'oben waag-Rechte
         ' Pixel coordinates start at 0, so Height - 1 is the last visible row. A line at Height
