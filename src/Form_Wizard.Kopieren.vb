@@ -133,10 +133,8 @@ Partial Public Class Form_Wizard
                             String_Content = Split(File_Content, vbCrLf, -1, CompareMethod.Text)
 
                             For i = 0 To UBound(String_Content)
-                                Dim Content As String = ReplaceStrings(String_Content(i).Trim, True, True)
-                                ' Only a path inside the folder of its own leading placeholder counts, as for the extracted files.
-                                Dim Ordner As String = Split(String_Content(i).Trim, "\")(0), Basis As String = ReplaceStrings(Ordner, True, True)
-                                If Trim(Content) <> "" AndAlso Basis <> Ordner AndAlso IsInsideFolder(Content, Basis) Then
+                                Dim Content As String = ListenPfad(String_Content(i))
+                                If Content <> "" Then
                                     If System.IO.File.Exists(Content) Then
                                         FO.MoveToRecycleBin(Content)
                                         Debug.Print(Content & ": " & System.IO.File.Exists(Content).ToString)
@@ -284,10 +282,8 @@ Partial Public Class Form_Wizard
                             String_Content = Split(File_Content, vbCrLf, -1, CompareMethod.Text)
 
                             For i = 0 To UBound(String_Content)
-                                Dim Content As String = ReplaceStrings(String_Content(i).Trim, True, True)
-                                ' Only a path inside the folder of its own leading placeholder counts, as for the extracted files.
-                                Dim Ordner As String = Split(String_Content(i).Trim, "\")(0), Basis As String = ReplaceStrings(Ordner, True, True)
-                                If Trim(Content) <> "" AndAlso Basis <> Ordner AndAlso IsInsideFolder(Content, Basis) Then
+                                Dim Content As String = ListenPfad(String_Content(i))
+                                If Content <> "" Then
                                     If System.IO.File.Exists(Content) Then
                                         Attr = System.IO.File.GetAttributes(Content)
                                         If System.IO.FileAttributes.Hidden <> (Attr And System.IO.FileAttributes.Hidden) Then
@@ -352,6 +348,14 @@ Partial Public Class Form_Wizard
         Catch
             Return False
         End Try
+    End Function
+
+    ' Pfad einer Zeile aus Del.txt/Hide.txt; "" wenn er nicht im Ordner seines eigenen Platzhalters liegt (wie bei den entpackten Dateien)
+    Private Function ListenPfad(ByVal Zeile As String) As String
+        Dim Pfad As String = ReplaceStrings(Zeile.Trim, True, True)
+        Dim Ordner As String = Split(Zeile.Trim, "\")(0), Basis As String = ReplaceStrings(Ordner, True, True)
+        If Trim(Pfad) <> "" AndAlso Basis <> Ordner AndAlso IsInsideFolder(Pfad, Basis) Then Return Pfad
+        Return ""
     End Function
 
     Private Sub A5_Stoppen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles A5_Stoppen.Click
